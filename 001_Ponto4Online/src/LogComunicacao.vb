@@ -1,3 +1,4 @@
+Imports Ponto4Online.Online
 Imports System.IO
 
 Public Class LogComunicacao

@@ -1,6 +1,6 @@
 Imports Kernel7x
 Imports System.ServiceModel
-Imports Secullum.Com8x
+Imports Galnelia.Com8x
 Imports System.Threading
 Imports System.IO
 Imports System.Text
@@ -2393,39 +2393,39 @@ Public Class Online
         End If
     End Sub
 
-    Public Function EnviarDataHora(dados As Comunicacao8x.sDadosDataHora) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.EnviarDataHora
+    Public Function EnviarDataHora(codigo As String, dados As Comunicacao8x.sDadosDataHora) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.EnviarDataHora
         Return s_comunicacao.EnviaDataEHora(dados)
     End Function
 
-    Public Function EnviarListaFuncionarios(listaEnvio() As Comunicacao8x.sDadosUsuario, ByRef listaErro As System.Collections.Generic.List(Of String)) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.EnviarListaFuncionarios
+    Public Function EnviarListaFuncionarios(codigo As String, listaEnvio() As Comunicacao8x.sDadosUsuario, ByRef listaErro As System.Collections.Generic.List(Of String)) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.EnviarListaFuncionarios
         Return s_comunicacao.EnviaUsuario(listaEnvio, listaErro)
     End Function
 
-    Public Function ReceberStatus(consulta As Comunicacao8x.TipoStatus, ByRef status As String) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.ReceberStatus
+    Public Function ReceberStatus(codigo As String, consulta As Comunicacao8x.TipoStatus, ByRef status As String) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.ReceberStatus
         Return s_comunicacao.RecebeStatus(consulta, status)
     End Function
 
-    Public Function ReceberRegistros(QuantReceber As Integer, valor As Integer, tipo As Comunicacao8x.TipoRecebimento, SomenteRegistrosPonto As Boolean, ByRef Registros As String, ByRef Fim As Boolean) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.ReceberRegistros
+    Public Function ReceberRegistros(codigo As String, QuantReceber As Integer, valor As Integer, tipo As Comunicacao8x.TipoRecebimento, SomenteRegistrosPonto As Boolean, ByRef Registros As String, ByRef Fim As Boolean) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.ReceberRegistros
         Return s_comunicacao.RecebeRegistros(QuantReceber, valor, tipo, SomenteRegistrosPonto, Registros, Fim)
     End Function
 
-    Public Function EnviarEmpregador(ByRef dados As Comunicacao8x.sDadosEmpregador) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.EnviarEmpregador
+    Public Function EnviarEmpregador(codigo As String, ByRef dados As Comunicacao8x.sDadosEmpregador) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.EnviarEmpregador
         Return s_comunicacao.EnviaEmpregador(dados)
     End Function
 
-    Public Function ReceberListaDigitais(ByRef lista() As String, Optional quantidadeDePacotesPorVez As Integer = 0) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.ReceberListaDigitais
+    Public Function ReceberListaDigitais(codigo As String, ByRef lista() As String, Optional quantidadeDePacotesPorVez As Integer = 0) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.ReceberListaDigitais
         Return s_comunicacao.ReceberListaDigitais(lista, 0)
     End Function
 
-    Public Function EnviaDigitais(lista() As String) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.EnviaDigitais
+    Public Function EnviaDigitais(codigo As String, lista() As String) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.EnviaDigitais
         Return s_comunicacao.EnviaDigitais(lista)
     End Function
 
-    Public Function RecebeDigitais(lista() As String) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.RecebeDigitais
+    Public Function RecebeDigitais(codigo As String, lista() As String) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.RecebeDigitais
         Return s_comunicacao.RecebeDigitais(lista)
     End Function
 
-    Public Function ApagarDigitais(ArrayDigitais() As String) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.ApagarDigitais
+    Public Function ApagarDigitais(codigo As String, ArrayDigitais() As String) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.ApagarDigitais
         Return s_comunicacao.ApagarDigitais(ArrayDigitais)
     End Function
 
@@ -2441,7 +2441,7 @@ Public Class Online
         Return s_comunicacao.RecebeConfiguracoes(dados)
     End Function
 
-    Public Sub CancelarComunicacao() Implements IServidorComunicacao.CancelarComunicacao
+    Public Sub CancelarComunicacao(codigo As String) Implements IServidorComunicacao.CancelarComunicacao
         s_comunicacao.CancelarComunicacao()
     End Sub
 

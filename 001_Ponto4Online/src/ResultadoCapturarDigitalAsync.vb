@@ -5,7 +5,7 @@
 Public Class ResultadoCapturarDigitalAsync
     Implements IAsyncResult
 
-    Public Property ResultadoCaptura As BiometriaGalnelia.TemplateScanner
+    Public Property ResultadoCaptura As BiometriaSecullum.TemplateScanner
 
     ReadOnly Property AsyncState As Object Implements IAsyncResult.AsyncState
         Get

@@ -1,6 +1,6 @@
 Imports System.Data
 Imports System.Data.OleDb
-Imports Secullum.DBA
+Imports Galnelia.DBA
 
 Public Class BancoDeDados
 
@@ -35,7 +35,7 @@ Public Class BancoDeDados
 	''' Rereads bc_config.ini and builds a new connection on every call, so each helper above does
 	''' too. With no file, it falls back to Access.
 	''' </summary>
-	Public Function RetornaConexao() As IDBConnection
+	Public Function RetornaConexao() As Secullum.DBA.IDBConnection
         Dim BD As Secullum.DBA.IDBConnection = Nothing
         If System.IO.File.Exists(AppPath & "bc_config.ini") Then
             Dim TIPO_BANCO As Byte = 0

@@ -1,4 +1,4 @@
-Imports Secullum.Com8x
+Imports Galnelia.Com8x
 Imports System.Text
 
 Public Class CadastroDigitais

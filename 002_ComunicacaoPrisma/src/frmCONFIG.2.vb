@@ -239,15 +239,15 @@ Partial Public Class frmCONFIG
 
     End Sub
 
-    Private Sub btnUSUARIO_ALTERAR_Click(sender As Object, e As EventArgs)
+    Private Sub btnUSUARIO_ALTERAR_Click(sender As Object, e As EventArgs) Handles btnUSUARIO_ALTERAR.Click
         CarregarDadosUsuario()
     End Sub
 
-    Private Sub btnRECEBER_LISTA_USUARIOS_Click(sender As Object, e As EventArgs)
+    Private Sub btnRECEBER_LISTA_USUARIOS_Click(sender As Object, e As EventArgs) Handles btnRECEBER_LISTA_USUARIOS.Click
         ListarUsuarios()
     End Sub
 
-    Private Sub btnUSUARIO_INCLUIR_Click(sender As Object, e As EventArgs)
+    Private Sub btnUSUARIO_INCLUIR_Click(sender As Object, e As EventArgs) Handles btnUSUARIO_INCLUIR.Click
         ' No columns means the list was never received, so duplicates could not be checked.
         If dtLISTA_USUARIOS.Columns.Count = 0 Then
             Mensagem("Para continuar o cadastro receba a lista de usuários através do botão ""Receber lista"".", MsgBoxStyle.Exclamation)
@@ -269,15 +269,15 @@ Partial Public Class frmCONFIG
         txtNOME.Focus()
     End Sub
 
-    Private Sub btnUSUARIO_CANCELAR_Click(sender As Object, e As EventArgs)
+    Private Sub btnUSUARIO_CANCELAR_Click(sender As Object, e As EventArgs) Handles btnUSUARIO_CANCELAR.Click
         pnlUSUARIOS.Visible = False
     End Sub
 
-    Private Sub txtUSUARIO_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtUSUARIO_TextChanged(sender As Object, e As EventArgs) Handles txtUSUARIO.TextChanged
         alterou_dados = True
     End Sub
 
-    Private Sub txtSENHA_USUARIO_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtSENHA_USUARIO_TextChanged(sender As Object, e As EventArgs) Handles txtSENHA_USUARIO.TextChanged
         alterou_dados = True
     End Sub
 

@@ -4,33 +4,33 @@ Imports System.Threading
 Partial Public Class frmCONFIG
     Inherits System.Windows.Forms.Form
 
-    Private Sub dgvLISTA_USUARIO_DoubleClick(sender As Object, e As EventArgs)
+    Private Sub dgvLISTA_USUARIO_DoubleClick(sender As Object, e As EventArgs) Handles dgvLISTA_USUARIO.DoubleClick
         CarregarDadosUsuario()
     End Sub
 
-    Private Sub btnUSUARIO_CONCLUIR_Click(sender As Object, e As EventArgs)
+    Private Sub btnUSUARIO_CONCLUIR_Click(sender As Object, e As EventArgs) Handles btnUSUARIO_CONCLUIR.Click
         ' The user is saved only when validation passes.
         If ConsistirDadosUsuario() Then
             IncluirAlterarUsuario()
         End If
     End Sub
 
-    Private Sub btnUSUARIO_EXCLUIR_Click(sender As Object, e As EventArgs)
+    Private Sub btnUSUARIO_EXCLUIR_Click(sender As Object, e As EventArgs) Handles btnUSUARIO_EXCLUIR.Click
         ExcluirUsuario()
     End Sub
 
-    Private Sub dgvLISTA_USUARIO_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub dgvLISTA_USUARIO_KeyDown(sender As Object, e As KeyEventArgs) Handles dgvLISTA_USUARIO.KeyDown
         ' The Delete key removes the selected user, the same as the delete button.
         If e.KeyCode = Keys.Delete Then
             ExcluirUsuario()
         End If
     End Sub
 
-    Private Sub lnkOBTER_IP_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs)
+    Private Sub lnkOBTER_IP_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnkOBTER_IP.LinkClicked
         txtIP_SERVIDOR.Text = RetornarIpLocal()
     End Sub
 
-    Private Sub cboMODO_TCP_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cboMODO_TCP_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboMODO_TCP.SelectedIndexChanged
         ' Index 0 is the mode without a server. Any other index asks for the server's address and
         ' port.
         If CByte(cboMODO_TCP.SelectedIndex) = 0 Then

@@ -1,4 +1,4 @@
-Imports Secullum.Com8x
+Imports Galnelia.Com8x
 Imports System.Threading
 
 ''' <summary>
@@ -20,6 +20,7 @@ Public Class frmENVIA_DIGITAL
     Private senhaUsuario As String
     Private m_modoTcp As Comunicacao8x.ModoTcp
     Private m_ipServidor As String
+    Private Delegate Sub EXIBE_STATUS_COMUNICACAO()
 
 #End Region
 

@@ -263,7 +263,7 @@ Module modPRINCIPAL
 
     Public Sub GravaErro(ByVal e As Exception)
 
-        Dim sbTexto As New Text.StringBuilder
+        Dim sbTexto As New System.Text.StringBuilder
 
         sbTexto.AppendLine(StrDup(30, "-"c))
         sbTexto.AppendLine(Now.ToString)
@@ -1025,7 +1025,7 @@ Module modPRINCIPAL
     Public Function RetornaIpServidorOnline() As String
 
         Dim bd As New BancoDeDados
-        Dim oConsulta As Conexao = bd.RetornaConexao
+        Dim oConsulta As Secullum.DBA.IDBConnection = bd.RetornaConexao
         Dim sql As String
 
         sql = "SELECT valor FROM configs WHERE nome = 'IPServidor'"

@@ -1,0 +1,21 @@
+Imports System.IO
+
+''' <summary>
+''' One batch of off-line punches, appended by Salvar to Batidas\Batidas - dd-MM-yyyy.txt in the service folder.
+''' </summary>
+Friend Class ArquivoBatidas
+
+    Private linhas As New List(Of String)
+
+    Public Sub InsereRegistro(cracha As String, data As Date, hora As String, equipamento As Integer, saida As Boolean, funcao As Integer)
+        linhas.Add(cracha.PadRight(21) & data.ToString("dd/MM/yyyy") & " " & hora & " " & If(saida, "S ", "E ") & equipamento.ToString("000") & " " & funcao.ToString("000"))
+    End Sub
+
+    Public Sub Salvar()
+        If linhas.Count = 0 Then Exit Sub
+        Directory.CreateDirectory(Online.CaminhoAplicacao & "Batidas")
+        File.AppendAllLines(Online.CaminhoAplicacao & "Batidas\Batidas - " & Now.ToString("dd-MM-yyyy") & ".txt", linhas, System.Text.Encoding.GetEncoding(1252))
+        linhas.Clear()
+    End Sub
+
+End Class
