@@ -78,7 +78,8 @@ Partial Public Class frmCONFIG
     Private dtLISTA_USUARIOS As DataTable
 
     ''' <summary>
-    ''' Device-side only: the .cfg keeps it inverted (see SalvaDados).
+    ''' What the device says of its cut setting (no control shows it); the .cfg keeps it negated,
+    ''' see SalvaDados.
     ''' </summary>
     Private nao_tem_configuracao_corte As Boolean
 
