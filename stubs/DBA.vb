@@ -166,7 +166,7 @@ Namespace Galnelia.DBA
         End Sub
 
         Public Sub New(ByVal StringConexao As String)
-            MyBase.New(Mono.Data.Sqlite.SqliteFactory.Instance, "Data Source=" & ArquivoJet(StringConexao) & ";FailIfMissing=True")
+            MyBase.New(Mono.Data.Sqlite.SqliteFactory.Instance, "Data Source=" & ArquivoJet(StringConexao) & ";FailIfMissing=True;Enlist=N")
         End Sub
 
         Private Shared Function ArquivoJet(ByVal StringConexao As String) As String

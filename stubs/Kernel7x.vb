@@ -52,15 +52,12 @@ Namespace Kernel7x
     End Enum
 
     ''' <summary>
-    ''' Builds the record Bio_CarregaTemplate/Bio_EnvTemplate take: badge;master;template in hexadecimal.
+    ''' Builds the record Bio_CarregaTemplate/Bio_EnvTemplate take from a template of one character a byte:
+    ''' badge;master;template in Base64.
     ''' </summary>
     Public Class Hamster
         Public Function SetUser(template As String, nIdentificador As String, master As Boolean) As String
-            Dim hexa As New StringBuilder
-            For Each c As Char In template
-                hexa.Append(Asc(c).ToString("X2"))
-            Next
-            Return nIdentificador & ";" & If(master, "1", "0") & ";" & hexa.ToString
+            Return nIdentificador & ";" & If(master, "1", "0") & ";" & Convert.ToBase64String(template.Select(Function(c) CByte(Asc(c))).ToArray)
         End Function
     End Class
 
@@ -436,7 +433,7 @@ Namespace Kernel7x
         End Sub
 #End Region
 
-#Region "Fingerprints (badge;finger;master;template in hexadecimal); the template code is the badge"
+#Region "Fingerprints (badge;finger;master;template in Base64); the template code is the badge"
         Public Sub Bio_DropTemplates()
             templates.Clear()
         End Sub
@@ -511,8 +508,8 @@ Namespace Kernel7x
             End If
             Dim campos() As String = linha.Split(";"c)
             Dim texto As New StringBuilder("T" & Integer.Parse(campos(1)).ToString("000"))
-            For i As Integer = 0 To campos(3).Length - 2 Step 2
-                texto.Append(Chr(Convert.ToByte(campos(3).Substring(i, 2), 16)))
+            For Each b As Byte In Convert.FromBase64String(campos(3))
+                texto.Append(Chr(b))
             Next
             Return texto.ToString
         End Function

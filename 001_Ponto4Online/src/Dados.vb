@@ -78,8 +78,7 @@ Friend Class Dados
         bd.Inicia_Update("configs")
         bd.Insere_Campo("valor", valor, Galnelia.DBA.TiposCampos.TextoComTam)
         bd.Insere_Where("nome", nome, Galnelia.DBA.TiposCampos.TextoComTam, "=")
-        Dim n As Integer = bd.Atualiza() : Console.WriteLine("DEBUG " & nome & "=" & valor & " -> " & n)
-        If n = 0 Then
+        If bd.Atualiza() = 0 Then
             bd.Inicia_Insert("configs")
             bd.Insere_Campo("nome", nome, Galnelia.DBA.TiposCampos.TextoComTam)
             bd.Insere_Campo("valor", valor, Galnelia.DBA.TiposCampos.TextoComTam)

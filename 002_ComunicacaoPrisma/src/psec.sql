@@ -28,6 +28,7 @@ create table funcionarios (
     id integer primary key,
     nome varchar(50),
     n_identificador varchar(20),
+    pis varchar(12),
     invisivel integer not null default 0,
     departamento_id integer
 );

@@ -1,7 +1,7 @@
 ' Stand-in for the PC-attached fingerprint reader (SecBio) the service keeps on-line. Its device folder is
 ' dispositivos\secbio\: a line added to entrada.txt is the badge of a person the reader identified (AcessoOnline);
-' digital.txt, when put there, is the next finger placed on it (the template in hexadecimal), taken by
-' CapturarUmaDigital; configuracao.txt holds its settings.
+' each line of amostra.txt (quality;template in Base64) is a finger placed on it, taken out by CapturarUmaDigital;
+' configuracao.txt holds its settings.
 Imports System.IO
 Imports System.Runtime.Serialization
 Imports System.Threading
@@ -14,6 +14,7 @@ Public Class BiometriaSecullum
         <DataMember()> Public Template() As Byte
         <DataMember()> Public Falha As Boolean
         <DataMember()> Public MensagemFalha As String
+        <DataMember()> Public Qualidade As Integer
         <DataMember()> Public BytesImagem() As Byte
         Public Imagem As System.Drawing.Image
     End Class
@@ -61,22 +62,28 @@ Public Class BiometriaSecullum
     End Property
 
     ''' <summary>
-    ''' Waits for a finger (digital.txt) and takes it; with templateComparar, it fails unless the finger is that one.
+    ''' Waits for a finger (the first line of amostra.txt) and takes it; with templateComparar, it fails unless the
+    ''' finger is that one.
     ''' </summary>
     Public Function CapturarUmaDigital(templateComparar As Byte(), fazerCadastramento As Boolean) As TemplateScanner
         Dim resultado As New TemplateScanner
-        Dim arquivo As String = dispositivo.Arquivo("digital.txt")
+        Dim arquivo As String = dispositivo.Arquivo("amostra.txt")
+        Dim amostras As New List(Of String)
         cancelou = False
-        While Not File.Exists(arquivo)
+        While amostras.Count = 0
             If cancelou Then
                 resultado.Falha = True
                 resultado.MensagemFalha = "Captura cancelada"
                 Return resultado
             End If
             Thread.Sleep(100)
+            If File.Exists(arquivo) Then amostras = File.ReadAllLines(arquivo).Where(Function(l) l.Trim <> "").ToList
         End While
-        resultado.Template = Hexa(File.ReadAllText(arquivo).Trim)
-        File.Delete(arquivo)
+        File.WriteAllLines(arquivo, amostras.Skip(1))
+
+        Dim campos() As String = amostras(0).Split(";"c)
+        resultado.Qualidade = Integer.Parse(campos(0))
+        resultado.Template = Convert.FromBase64String(campos(1).Trim)
         If templateComparar IsNot Nothing AndAlso Not templateComparar.SequenceEqual(resultado.Template) Then
             resultado.Falha = True
             resultado.MensagemFalha = "Digital não confere"
@@ -115,14 +122,6 @@ Public Class BiometriaSecullum
             Next
         End Using
         Return ""
-    End Function
-
-    Private Shared Function Hexa(texto As String) As Byte()
-        Dim bytes(texto.Length \ 2 - 1) As Byte
-        For i As Integer = 0 To bytes.Length - 1
-            bytes(i) = Convert.ToByte(texto.Substring(i * 2, 2), 16)
-        Next
-        Return bytes
     End Function
 
 End Class

@@ -1,6 +1,6 @@
 ' Stand-in for the on-line connection to a Prisma/Primme clock (8x family). Its device folder is keyed by the
-' equipment's IP address in the database, else its code: each AFD line added to entrada.txt there is an event
-' the clock reports (RecebeuEvento).
+' equipment's IP address in the database, else its code: each AFD line added to entrada.txt there is a punch the
+' clock keeps (appended to registros.txt, as Com8x reads it) and reports (RecebeuEvento).
 Imports System.IO
 
 Namespace HenryPrismaPrimme
@@ -58,6 +58,7 @@ Namespace HenryPrismaPrimme
 
         Private Sub Recebeu(linhaAfd As String)
             Try
+                File.AppendAllText(dispositivo.Arquivo("registros.txt"), linhaAfd & Environment.NewLine)
                 InformaEvento(codigo, linhaAfd)
             Catch ex As Exception
                 InformaException(codigo, ex)
