@@ -6,7 +6,6 @@ Module Principal
 
     Sub Main(args As String())
         Dim pasta As String = If(args.Length > 0, args(0), AppDomain.CurrentDomain.BaseDirectory)
-        IO.Directory.CreateDirectory(IO.Path.Combine(pasta, "Recebidos"))
         Dim servidor As New Online(pasta)
         servidor.Iniciar()
         Console.ReadLine()
