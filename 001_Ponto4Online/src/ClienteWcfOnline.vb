@@ -22,7 +22,12 @@ Public Class ClienteWcfOnline
 
         Dim binding As New NetTcpBinding(SecurityMode.None) With {.SendTimeout = New TimeSpan(0, 30, 0), .ReceiveTimeout = .SendTimeout, .MaxBufferSize = .MaxBufferSize * 50, .MaxReceivedMessageSize = .MaxBufferSize, .ReaderQuotas = System.Xml.XmlDictionaryReaderQuotas.Max}
         _fabrica = New DuplexChannelFactory(Of IServidorComunicacao)(New InstanceContext(If(retorno, Me)), binding, New EndpointAddress("net.tcp://" & ip & "/"))
-        Return _fabrica.CreateChannel()
+        Try
+            Return _fabrica.CreateChannel()
+        Catch ex As System.Net.Sockets.SocketException
+            ' Mono connects here already; a service that does not answer is told as WCF tells it on the first call.
+            Throw New EndpointNotFoundException(ex.Message, ex)
+        End Try
     End Function
 
     Public Sub FecharCanalComunicacaoOnline()
