@@ -4,7 +4,8 @@
 ' place in the order added. What is sent lands there, one file per kind (relogio, acesso, periodos, horarios,
 ' sirenes, feriados, mensagens, funcoes, empregador, usuarios, digitais .txt); registros.txt holds the off-line
 ' punches (dd/MM/yyyy HH:mm;badge;E|S[;function]) and afd.txt the AFD. Once connected, each line added to
-' entrada.txt (badge[;E|S|G[;function]]) is a swipe (OnRegistro), answered in resposta.txt (message;L|N).
+' entrada.txt (badge[;E|S|G[;function[;dd/MM/yyyy HH:mm, the card's clock, else now]]]) is a swipe (OnRegistro),
+' answered in resposta.txt (message;L|N).
 Imports System.IO
 Imports System.Text
 Imports System.Threading
@@ -276,8 +277,9 @@ Namespace Kernel7x
 
         Public Sub RegistroOn(ti As Integer, ByRef numeroEquip As Byte, ByRef funcao As Byte, ByRef pis As String, ByRef dataHora As Date, ByRef flagRegistro As SFlagRegistro, ByRef livre As Boolean, ByRef master As Boolean, ByRef vazio As Boolean, ByRef visitante As Boolean, ByRef fonteEntrada As SFonteEntrada, ByRef flagNegado As STipoNegado)
             Dim c As Card = Opera(ti)
-            dataHora = Now
-            LeRegistro(c, c.Registro.Split(";"c), numeroEquip, funcao, pis, flagRegistro, livre, fonteEntrada, flagNegado)
+            Dim campos() As String = c.Registro.Split(";"c)
+            dataHora = If(campos.Length > 3, Date.ParseExact(campos(3), "dd/MM/yyyy HH:mm", Nothing), Now)
+            LeRegistro(c, campos, numeroEquip, funcao, pis, flagRegistro, livre, fonteEntrada, flagNegado)
             master = False
             vazio = False
             visitante = False

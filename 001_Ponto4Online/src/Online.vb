@@ -777,6 +777,7 @@ Public Class Online
             {.ID = Integer.Parse(dr("id").ToString), _
             .Codigo = dr("codigo").ToString, _
             .Tipo = TEquipamento.Inner, _
+            .ThreadIndex = -1, _
             .Catraca = dr("catraca"), _
             .ControleGiro = dr("controlar_giro"), _
             .Conectado = False, _

@@ -1,7 +1,8 @@
 ' Part of the device stand-ins compiled into the service (Inner, HenryPrismaPrimmeOnline, BiometriaSecullum):
 ' a device's memory is the folder <DISPOSITIVOS>\<key>\ (DISPOSITIVOS unset: "dispositivos" beside the running
 ' executable). While started, an on-line device takes each line added to entrada.txt there and writes the
-' program's answer to resposta.txt beside it.
+' program's answer to resposta.txt beside it. A device whose folder does not exist is not there: it connects
+' when the folder appears.
 Imports System.IO
 Imports System.Text
 Imports System.Threading
@@ -20,7 +21,6 @@ Friend Class Dispositivo
         Dim raiz As String = Environment.GetEnvironmentVariable("DISPOSITIVOS")
         If String.IsNullOrEmpty(raiz) Then raiz = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "dispositivos")
         Pasta = Path.Combine(raiz, chave)
-        Directory.CreateDirectory(Pasta)
         entrada = Arquivo("entrada.txt")
     End Sub
 
@@ -36,7 +36,7 @@ Friend Class Dispositivo
 
     ''' <summary>
     ''' From now on, each line added to entrada.txt goes to aoReceber, on the device's own thread, which first
-    ''' runs aoConectar (the device connects a moment after it is started).
+    ''' runs aoConectar (the device connects a moment after it is started, once its folder exists).
     ''' </summary>
     Sub Iniciar(aoReceber As Action(Of String), Optional aoConectar As Action = Nothing)
         If thr IsNot Nothing Then Exit Sub
@@ -59,14 +59,18 @@ Friend Class Dispositivo
 
     Private Sub Escuta()
         Dim eu As Thread = Thread.CurrentThread
-        If conectou IsNot Nothing Then Entrega(conectou)
+        Dim conectado As Boolean = False
         While thr Is eu
-            If Not Pausado Then
+            Thread.Sleep(200)
+            If Not conectado AndAlso Directory.Exists(Pasta) Then
+                conectado = True
+                If conectou IsNot Nothing Then Entrega(conectou)
+            End If
+            If conectado AndAlso Not Pausado Then
                 For Each linha As String In NovasLinhas()
                     Entrega(Sub() acao(linha))
                 Next
             End If
-            Thread.Sleep(200)
         End While
     End Sub
 
