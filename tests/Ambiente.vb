@@ -24,11 +24,12 @@ Module Ambiente
         Return pasta
     End Function
 
-    ''' <summary>Cria um psec.dat vazio a partir do psec.sql e executa os comandos dados.</summary>
+    ''' <summary>Cria um psec.dat vazio a partir do psec.sql e executa os comandos dados, fora da TransactionScope
+    ''' que o WCF do Mono deixa na thread que abre um ServiceHost ou cria um canal.</summary>
     Public Sub CriaBanco(ParamArray comandos() As String)
         Dim arquivo As String = Path.Combine(Application.StartupPath, "..", "psec.dat")
         If File.Exists(arquivo) Then File.Delete(arquivo)
-        Using conexao As New SqliteConnection("Data Source=" & arquivo)
+        Using conexao As New SqliteConnection("Data Source=" & arquivo & ";Enlist=N")
             conexao.Open()
             Using cmd As SqliteCommand = conexao.CreateCommand
                 cmd.CommandText = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "psec.sql")) & String.Join(";", comandos)

@@ -57,7 +57,7 @@ Public Class DispositivosOnlineTestes
 
     ''' <summary>Executa o SQL no psec.dat do serviço (criado aqui, fora da pasta que os outros testes dividem).</summary>
     Private Sub Executa(sql As String)
-        Using conexao As New SqliteConnection("Data Source=" & Path.Combine(pasta, "psec.dat"))
+        Using conexao As New SqliteConnection("Data Source=" & Path.Combine(pasta, "psec.dat") & ";Enlist=N")
             conexao.Open()
             Using cmd As SqliteCommand = conexao.CreateCommand
                 cmd.CommandText = sql
@@ -83,7 +83,7 @@ Public Class DispositivosOnlineTestes
     ''' <summary>As batidas importadas (funcionario;data;hora;equipamento;saida;nsr), ordenadas.</summary>
     Private Function Batidas() As String()
         Try
-            Using conexao As New SqliteConnection("Data Source=" & Path.Combine(pasta, "psec.dat"))
+            Using conexao As New SqliteConnection("Data Source=" & Path.Combine(pasta, "psec.dat") & ";Enlist=N")
                 conexao.Open()
                 Using cmd As SqliteCommand = conexao.CreateCommand
                     cmd.CommandText = "select funcionario_id || ';' || data || ';' || hora || ';' || equipamento_id || ';' || saida || ';' || nsr from ponto4_batidas"
