@@ -107,6 +107,11 @@ Public Class ConfiguracaoTestes
     <Fact>
     Public Sub UsuariosSaoIncluidosAlteradosEExcluidos()
         AbreUsuarios("ANA;52998224725;123456;77")
+        ' O login do Hexa, ao alcance na aba Comunicação, é o que conecta e vai para o .cfg.
+        File.WriteAllLines(Path.Combine(dispositivo, "configuracoes.txt"), {"Usuario=ANA", "SenhaUsuario=123456"})
+        Assert.True(formulario.tabCOMUNICACAO.DisplayRectangle.Contains(formulario.txtSENHA_USUARIO.Bounds))
+        formulario.txtUSUARIO.Text = "ANA"
+        formulario.txtSENHA_USUARIO.Text = "123456"
         Clica(formulario.btnRECEBER_LISTA_USUARIOS)
         Assert.Equal(1, formulario.dgvLISTA_USUARIO.Rows.Count)
 
@@ -138,6 +143,8 @@ Public Class ConfiguracaoTestes
         confirma.Dispose()
         Assert.Equal({"CARLOS;39053344705;654321;88"}, Usuarios)
         Assert.Equal(1, formulario.dgvLISTA_USUARIO.Rows.Count)
+        Clica(formulario.btnCONCLUIR)
+        Assert.Contains("SenhaUsuario=123456", File.ReadAllLines(RetornaNomeArquivoConfigs))
     End Sub
 
     <Fact>

@@ -131,6 +131,8 @@ Partial Public Class frmCONFIG
         txtUSUARIO.Visible = ehHexa
         lblSENHA_USUARIO.Visible = ehHexa
         txtSENHA_USUARIO.Visible = ehHexa
+        ' The designer puts the block past the tab's bottom edge: the tab scrolls to it.
+        tabCOMUNICACAO.AutoScroll = ehHexa
         If Not ehHexa Then tcCONFIGS.TabPages.Remove(tabUSUARIOS)
 
         If SemEnvioArquivo Then
