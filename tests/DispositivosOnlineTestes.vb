@@ -128,6 +128,10 @@ Public Class DispositivosOnlineTestes
         Dim canal As IServidorComunicacao = cliente.CriarCanalComunicacaoOnline("127.0.0.1", visualizador)
         canal.AdicionarClienteContexto()
         Assert.True(Espera(Function() {1, 2, 3, 4}.All(Function(id) canal.RetornaStatusComunicacao(id))))
+        ' Um visualizador que fechou sai da lista no primeiro aviso, enquanto os outros equipamentos avisam.
+        Dim fechado As New ClienteWcfOnline
+        fechado.CriarCanalComunicacaoOnline("127.0.0.1", New Visualizador).AdicionarClienteContexto()
+        fechado.FecharCanalComunicacaoOnline()
 
         Passa("1", "100")
         Passa("2", "100;S", "999")

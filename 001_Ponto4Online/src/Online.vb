@@ -160,7 +160,9 @@ Public Class Online
 
     Public Sub AdicionarClienteContexto() Implements IServidorComunicacao.AdicionarClienteContexto
         _contexto = OperationContext.Current
-        s_listaContexto.Add(_contexto.SessionId, _contexto.GetCallbackChannel(Of IComunicacaoCallback)())
+        SyncLock s_listaContexto
+            s_listaContexto.Add(_contexto.SessionId, _contexto.GetCallbackChannel(Of IComunicacaoCallback)())
+        End SyncLock
     End Sub
 
     Public Sub Iniciar()
@@ -948,17 +950,20 @@ Public Class Online
 
         Dim listaPendentes As New List(Of String)
 
-        For Each item As KeyValuePair(Of String, IComunicacaoCallback) In s_listaContexto
-            Try
-                item.Value.AcessoOnline(dadosAcesso)
-            Catch ex As Exception
-                listaPendentes.Add(item.Key)
-            End Try
-        Next
+        ' Os equipamentos avisam cada um na sua thread: a lista não pode mudar enquanto outra a percorre.
+        SyncLock s_listaContexto
+            For Each item As KeyValuePair(Of String, IComunicacaoCallback) In s_listaContexto
+                Try
+                    item.Value.AcessoOnline(dadosAcesso)
+                Catch ex As Exception
+                    listaPendentes.Add(item.Key)
+                End Try
+            Next
 
-        For Each chave As String In listaPendentes
-            s_listaContexto.Remove(chave)
-        Next
+            For Each chave As String In listaPendentes
+                s_listaContexto.Remove(chave)
+            Next
+        End SyncLock
 
     End Sub
 
