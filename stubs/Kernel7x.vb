@@ -80,6 +80,7 @@ Namespace Kernel7x
             Public Pasta As String
             Public Conectado As Boolean
             Public Informado As Boolean
+            Public ConectaEm As Date
             Public Posicao As Long
             Public UltimoErro As Integer
             Public Registro As String
@@ -131,10 +132,12 @@ Namespace Kernel7x
         End Function
 
         ''' <summary>
-        ''' The card connects a moment later, on the SDK's thread (OnStatus, then OnExistOff if it holds punches).
+        ''' The card connects a moment later, on the SDK's thread (OnStatus, then OnExistOff if it holds punches): as a
+        ''' real link, not before the program has put it in its list of equipments.
         ''' </summary>
         Public Sub SetConectado(ti As Integer, conectado As Boolean)
             cards(ti).Conectado = conectado
+            cards(ti).ConectaEm = Now.AddMilliseconds(300)
             cards(ti).Informado = False
         End Sub
 
@@ -156,7 +159,7 @@ Namespace Kernel7x
             While True
                 For ti As Integer = 0 To cards.Count - 1
                     Dim c As Card = cards(ti)
-                    If c Is Nothing OrElse Not c.Conectado Then Continue For
+                    If c Is Nothing OrElse Not c.Conectado OrElse Now < c.ConectaEm Then Continue For
                     Try
                         If Not c.Informado Then
                             c.Informado = True

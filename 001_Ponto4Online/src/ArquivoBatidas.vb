@@ -14,7 +14,10 @@ Friend Class ArquivoBatidas
     Public Sub Salvar()
         If linhas.Count = 0 Then Exit Sub
         Directory.CreateDirectory(Online.CaminhoAplicacao & "Batidas")
-        File.AppendAllLines(Online.CaminhoAplicacao & "Batidas\Batidas - " & Now.ToString("dd-MM-yyyy") & ".txt", linhas, System.Text.Encoding.GetEncoding(1252))
+        ' Each equipment saves from its own thread, and the file is one for all of them.
+        SyncLock GetType(ArquivoBatidas)
+            File.AppendAllLines(Online.CaminhoAplicacao & "Batidas\Batidas - " & Now.ToString("dd-MM-yyyy") & ".txt", linhas, System.Text.Encoding.GetEncoding(1252))
+        End SyncLock
         linhas.Clear()
     End Sub
 
