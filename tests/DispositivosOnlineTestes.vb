@@ -230,6 +230,26 @@ Public Class DispositivosOnlineTestes
     End Sub
 
     <Fact>
+    Public Sub SemAPastaRecebidosOServicoSegueEGravaABatida()
+        ' O Ponto4Online.exe num processo seu, como o sistema o roda: uma exceção numa thread sua o encerraria.
+        Directory.Delete(Path.Combine(pasta, "Recebidos"))
+        Executa(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "psec.sql")) & ";" & PRISMA &
+                ";insert into funcionarios(id,nome,n_identificador,pis) values(1,'Ana','100','012345678901')")
+        Directory.CreateDirectory(Path.Combine(dispositivos, "3"))
+        Dim inicio As New ProcessStartInfo("mono", "Ponto4Online.exe """ & pasta & """") With {.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory, .UseShellExecute = False, .RedirectStandardInput = True}
+        inicio.EnvironmentVariables("DISPOSITIVOS") = dispositivos
+        Using servico As Process = Process.Start(inicio)
+            Assert.True(Espera(Function() Arquivo("LogComunicacao").Contains("3 - Conectado")))
+            Passa("3", Afd(1, New Date(2026, 3, 10, 8, 0, 0), "012345678901"))
+            Assert.True(Espera(Function() Batidas.Length = 1))
+            Assert.Equal({"1;2026-03-10;08:00;3;0;000000001"}, Batidas)
+            Assert.False(servico.HasExited)
+            servico.StandardInput.Close()
+            Assert.True(servico.WaitForExit(30000))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EquipamentoQueNaoConectaEnviaOAvisoPorEmailAsVezesConfiguradas()
         Using smtp As New ServidorSmtp
             Inicia({}, HENRY7X, PRISMA, EMAIL_SEM_PORTA, "insert into configs(nome,valor) values('EmailPorta','" & smtp.Porta & "'),('OnlineAvisoTimeout','1'),('OnlineAvisoVezes','2')")

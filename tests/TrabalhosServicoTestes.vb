@@ -6,7 +6,8 @@ Imports Xunit
 
 ''' <summary>
 ''' O serviço on-line no próprio processo, com o Henry 7x de código 1 (127.0.0.1 por TCP/IP) e o leitor SecBio
-''' de código 2; o sistema principal é um cliente duplex em net.tcp://127.0.0.1/ que recolhe o que volta.
+''' de código 2, este antes na lista de equipamentos; o sistema principal é um cliente duplex em net.tcp://127.0.0.1/
+''' que recolhe o que volta.
 ''' </summary>
 Public Class TrabalhosServicoTestes
     Implements IDisposable
@@ -67,7 +68,7 @@ Public Class TrabalhosServicoTestes
         Microsoft.Win32.Registry.SetValue("HKEY_USERS\.DEFAULT\Control Panel\International", "sShortDate", "dd/MM/yyyy")
         Environment.SetEnvironmentVariable("DISPOSITIVOS", Path.GetDirectoryName(relogio))
         CriaBanco("insert into configs (nome, valor) values ('IPServidorManual', 'TRUE')",
-                  "insert into equipamentos (id, codigo, tipo, tipo_com, ip, on_line) values (1, 1, 3, 1, '127.0.0.1', 1), (2, 2, 25, 0, '', 1)",
+                  "insert into equipamentos (id, codigo, tipo, tipo_com, ip, on_line) values (2, 1, 3, 1, '127.0.0.1', 1), (1, 2, 25, 0, '', 1)",
                   "insert into funcionarios (id, nome, n_identificador) values (1, 'Ana', '1001')",
                   "insert into funcionarios_digitais (id, funcionario_id, template) values (1, 1, X'010203')")
         File.Copy(Path.Combine(Application.StartupPath, "..", "psec.dat"), Path.Combine(pasta, "psec.dat"))
@@ -169,7 +170,7 @@ Public Class TrabalhosServicoTestes
     Public Sub RecebeRegistrosEApagaOsDoRelogio()
         ' O relógio conecta e só então guarda as batidas (as de antes iriam para a importação off-line).
         Dim limite As Date = Now.AddSeconds(10)
-        While Not canal.RetornaStatusComunicacao(1) AndAlso Now < limite
+        While Not canal.RetornaStatusComunicacao(2) AndAlso Now < limite
             Thread.Sleep(100)
         End While
         Thread.Sleep(500)

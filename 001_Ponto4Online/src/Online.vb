@@ -106,6 +106,8 @@ Public Class Online
     Private nomeArquivoRecebidos As String
     Private nomeArquivoRejeitados As String
     Private lockArquivoRecebidos As New Object
+    ' oREGS is replaced after each import, so it cannot be its own lock.
+    Private lockRegistros As New Object
 
     Public Sub New(CaminhoDaAplicacao As String)
         Try
@@ -819,7 +821,7 @@ Public Class Online
 
     Private Sub InsereRegistro(data As DateTime, hora As String, cracha As String, equipamento_id As Integer, saida As Boolean, funcao As String, Optional nsr As String = "", Optional porPis As Boolean = False)
         Try
-            SyncLock oREGS
+            SyncLock lockRegistros
                 tmrImportar.Stop()
                 tmrImportar.Start()
                 oREGS.IncluirRegistro(data, hora, cracha, equipamento_id, saida, funcao, nsr, If(porPis, Ponto4DLL.TipoCampoImportacao.Pis, Ponto4DLL.TipoCampoImportacao.Numero_Cracha), -1, Nothing, Nothing, Nothing)
@@ -833,7 +835,7 @@ Public Class Online
 
         Try
             If oREGS Is Nothing Then Exit Sub
-            SyncLock oREGS
+            SyncLock lockRegistros
                 oREGS.ImportaBatidas(True)
                 SalvarRejeitados()
                 oREGS = Nothing
@@ -1241,7 +1243,7 @@ Public Class Online
                                                        If _cancelouComu Then Return r
                                                        _ultimoErroKernel = 0
                                                        r.Erro = Not oKernel.EnviaDataHora(equipamentos(IndiceEquipamento).ThreadIndex, Now)
-                                                       If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Then Exit Do
+                                                       If Not ContinuarTentando(IndiceEquipamento) Then Exit Do
                                                    Loop
                                                    If r.Erro Then r.Mensagem = RetornaErroHenry7x(oKernel.ThreadLastError(equipamentos(IndiceEquipamento).ThreadIndex))
 
@@ -1316,7 +1318,7 @@ Public Class Online
                                                        End If
                                                        _ultimoErroKernel = 0
                                                        r.Erro = Not oKernel.EnviaListaAcesso(equipamentos(IndiceEquipamento).ThreadIndex)
-                                                       If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Then Exit Do
+                                                       If Not ContinuarTentando(IndiceEquipamento) Then Exit Do
                                                    Loop
 
                                                    If r.Erro Then
@@ -1331,7 +1333,7 @@ Public Class Online
                                                            End If
                                                            _ultimoErroKernel = 0
                                                            r.Erro = Not oKernel.EnviaPeriodos(equipamentos(IndiceEquipamento).ThreadIndex)
-                                                           If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Then Exit Do
+                                                           If Not ContinuarTentando(IndiceEquipamento) Then Exit Do
                                                        Loop
 
                                                        If r.Erro Then
@@ -1346,7 +1348,7 @@ Public Class Online
                                                                End If
                                                                _ultimoErroKernel = 0
                                                                r.Erro = Not oKernel.EnviaHorarios(equipamentos(IndiceEquipamento).ThreadIndex)
-                                                               If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Then Exit Do
+                                                               If Not ContinuarTentando(IndiceEquipamento) Then Exit Do
                                                            Loop
 
                                                            If r.Erro Then
@@ -1379,7 +1381,7 @@ Public Class Online
                                                        If _cancelouComu Then Return r
                                                        _ultimoErroKernel = 0
                                                        r.Erro = Not oKernel.EnviaAcionamentos(equipamentos(IndiceEquipamento).ThreadIndex)
-                                                       If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Then Exit Do
+                                                       If Not ContinuarTentando(IndiceEquipamento) Then Exit Do
                                                    Loop
                                                    If r.Erro Then r.Mensagem = RetornaErroHenry7x(oKernel.ThreadLastError(equipamentos(IndiceEquipamento).ThreadIndex))
 
@@ -1405,7 +1407,7 @@ Public Class Online
                                                        If _cancelouComu Then Return r
                                                        _ultimoErroKernel = 0
                                                        r.Erro = Not oKernel.EnviaFeriados(equipamentos(IndiceEquipamento).ThreadIndex)
-                                                       If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Then Exit Do
+                                                       If Not ContinuarTentando(IndiceEquipamento) Then Exit Do
                                                    Loop
                                                    If r.Erro Then r.Mensagem = RetornaErroHenry7x(oKernel.ThreadLastError(equipamentos(IndiceEquipamento).ThreadIndex))
 
@@ -1431,7 +1433,7 @@ Public Class Online
                                                        If _cancelouComu Then Return r
                                                        _ultimoErroKernel = 0
                                                        r.Erro = Not oKernel.EnviaMsgsEspecificas(equipamentos(IndiceEquipamento).ThreadIndex)
-                                                       If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Then Exit Do
+                                                       If Not ContinuarTentando(IndiceEquipamento) Then Exit Do
                                                    Loop
                                                    If r.Erro Then r.Mensagem = RetornaErroHenry7x(oKernel.ThreadLastError(equipamentos(IndiceEquipamento).ThreadIndex))
 
@@ -1457,7 +1459,7 @@ Public Class Online
                                                        If _cancelouComu Then Return r
                                                        _ultimoErroKernel = 0
                                                        r.Erro = Not oKernel.EnviaFuncoes(equipamentos(IndiceEquipamento).ThreadIndex)
-                                                       If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Then Exit Do
+                                                       If Not ContinuarTentando(IndiceEquipamento) Then Exit Do
                                                    Loop
                                                    If r.Erro Then r.Mensagem = RetornaErroHenry7x(oKernel.ThreadLastError(equipamentos(IndiceEquipamento).ThreadIndex))
 
@@ -1625,10 +1627,13 @@ Public Class Online
 
                                                    InformaProgresso("Apagando todas digitais", 0, 0)
                                                    Do
-                                                       If _cancelouComu Then Return r
+                                                       If _cancelouComu Then
+                                                           oKernel.EndLargeTransfer(equipamentos(IndiceEquipamento).ThreadIndex)
+                                                           Return r
+                                                       End If
                                                        _ultimoErroKernel = 0
                                                        r.Erro = Not oKernel.Bio_DelTemplateTodas(equipamentos(IndiceEquipamento).ThreadIndex)
-                                                       If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Then Exit Do
+                                                       If Not ContinuarTentando(IndiceEquipamento) Then Exit Do
                                                    Loop
 
                                                    If r.Erro Then
@@ -1655,7 +1660,7 @@ Public Class Online
                                                            If _cancelouComu Then Exit For
                                                            _ultimoErroKernel = 0
                                                            r.Erro = Not oKernel.Bio_DelTemplate(equipamentos(IndiceEquipamento).ThreadIndex, linha("template_codigo").ToString, True)
-                                                           If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Then Exit Do
+                                                           If Not ContinuarTentando(IndiceEquipamento) Then Exit Do
                                                        Loop
 
                                                        If r.Erro Then
@@ -1753,11 +1758,14 @@ Public Class Online
                                                            digiCadastrada = False
 
                                                            Do
-                                                               If _cancelouComu Then Return r
+                                                               If _cancelouComu Then
+                                                                   oKernel.EndLargeTransfer(equipamentos(IndiceEquipamento).ThreadIndex)
+                                                                   Return r
+                                                               End If
                                                                _ultimoErroKernel = 0
 
                                                                digiCadastrada = oKernel.Bio_UsuarioExiste(equipamentos(IndiceEquipamento).ThreadIndex, linha("template_codigo"))
-                                                               If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Then Exit Do
+                                                               If Not ContinuarTentando(IndiceEquipamento) Then Exit Do
                                                            Loop
 
                                                            If RetornaUltimoErro(IndiceEquipamento) <> 0 Then
@@ -1873,7 +1881,7 @@ Public Class Online
                                                        If _cancelouComu Then Return r
                                                        _ultimoErroKernel = 0
                                                        r.Erro = Not oKernel.EnviaDadosEmpregador(equipamentos(IndiceEquipamento).ThreadIndex, razaoSocial, local, cnpjCei, cei, tipoEmpregador)
-                                                       If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Then Exit Do
+                                                       If Not ContinuarTentando(IndiceEquipamento) Then Exit Do
                                                    Loop
 
                                                    If r.Erro Then
@@ -1938,10 +1946,10 @@ Public Class Online
                                                                If _cancelouComu Then Return r
                                                                _ultimoErroKernel = 0
                                                                r.Erro = Not oKernel.EnviaUsuarioEquipamento(equipamentos(IndiceEquipamento).ThreadIndex, matriculaEnviar, pisequipamento, nomeFuncionario, verificarDigital, operacao)
-                                                               If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Or RetornaUltimoErro(equipamentos(IndiceEquipamento).ThreadIndex) = 19 Then Exit Do
+                                                               If Not ContinuarTentando(IndiceEquipamento) Or RetornaUltimoErro(IndiceEquipamento) = 19 Then Exit Do
                                                            Loop
 
-                                                           If RetornaUltimoErro(equipamentos(IndiceEquipamento).ThreadIndex) = 19 Then r.Erro = False
+                                                           If RetornaUltimoErro(IndiceEquipamento) = 19 Then r.Erro = False
 
                                                            If r.Erro Then
                                                                r.Mensagem = RetornaErroHenry7x(oKernel.ThreadLastError(equipamentos(IndiceEquipamento).ThreadIndex))
@@ -1960,7 +1968,7 @@ Public Class Online
                                                            If _cancelouComu Then Return r
                                                            _ultimoErroKernel = 0
                                                            r.Erro = Not oKernel.RecebeListaUsuarioEquipamento(equipamentos(IndiceEquipamento).ThreadIndex)
-                                                           If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Then Exit Do
+                                                           If Not ContinuarTentando(IndiceEquipamento) Then Exit Do
                                                        Loop
 
                                                        If r.Erro Then
@@ -1994,10 +2002,10 @@ Public Class Online
                                                                        If _cancelouComu Then Return r
                                                                        _ultimoErroKernel = 0
                                                                        r.Erro = Not oKernel.EnviaUsuarioEquipamento(equipamentos(IndiceEquipamento).ThreadIndex, linhaRetorno("matriculas").ToString, pisListaTemporaria, "", False, SOperacaoUsuarioEquipamento.ouDelete)
-                                                                       If Not ContinuarTentando(equipamentos(IndiceEquipamento).ThreadIndex) Or RetornaUltimoErro(equipamentos(IndiceEquipamento).ThreadIndex) = 19 Then Exit Do
+                                                                       If Not ContinuarTentando(IndiceEquipamento) Or RetornaUltimoErro(IndiceEquipamento) = 19 Then Exit Do
                                                                    Loop
 
-                                                                   If RetornaUltimoErro(equipamentos(IndiceEquipamento).ThreadIndex) = 19 Then r.Erro = False
+                                                                   If RetornaUltimoErro(IndiceEquipamento) = 19 Then r.Erro = False
 
                                                                    If r.Erro Then
                                                                        r.Mensagem = RetornaErroHenry7x(oKernel.ThreadLastError(equipamentos(IndiceEquipamento).ThreadIndex))
@@ -2031,7 +2039,7 @@ Public Class Online
                                                If _cancelouComu Then Return resposta
                                                _ultimoErroKernel = 0
                                                resposta.Erro = Not oKernel.ColetaEventos(equipamentos(index).ThreadIndex, RetornaCaminhoAFD(CodigoEquipamento))
-                                               If Not ContinuarTentando(equipamentos(index).ThreadIndex) Then Exit Do
+                                               If Not ContinuarTentando(index) Then Exit Do
                                            Loop
                                        Else
                                            Do
@@ -2039,7 +2047,7 @@ Public Class Online
                                                _ultimoErroKernel = 0
                                                'Funcionando sem setar CNPJ e CEI
                                                resposta.Erro = Not oKernel.ColetaEventosEx(equipamentos(index).ThreadIndex, RetornaCaminhoAFD(CodigoEquipamento), Data, "", "", "", "", SIdEmpregador.Sid_empre_cgc)
-                                               If Not ContinuarTentando(equipamentos(index).ThreadIndex) Then Exit Do
+                                               If Not ContinuarTentando(index) Then Exit Do
                                            Loop
                                        End If
 
@@ -2145,12 +2153,14 @@ Public Class Online
                     .Conectado = False
                 }
 
-            If _biometriaSecullum Is Nothing Then
+            ' Every reader shares one object: its handlers are added and it starts only once.
+            Dim novoLeitor As Boolean = _biometriaSecullum Is Nothing
+            If novoLeitor Then
                 _biometriaSecullum = New BiometriaSecullum(CaminhoAplicacao)
             End If
             eq.ComunicacaoEquipamento = _biometriaSecullum
 
-            If eq.ComunicacaoEquipamento IsNot Nothing Then
+            If novoLeitor Then
 
                 AddHandler eq.ComunicacaoEquipamento.RecebeuEvento, AddressOf RecebeuEvento
                 AddHandler eq.ComunicacaoEquipamento.MudouEstadoConexao, AddressOf MudouEstadoConexao
@@ -2223,11 +2233,15 @@ Public Class Online
     Private Sub SalvarRecebidos(linhaArquivo As String)
         Dim iniciar As New Threading.Thread(
                 Sub()
-                    SyncLock lockArquivoRecebidos
-                        Using stream As New StreamWriter(CaminhoAplicacao & "Recebidos\" & nomeArquivoRecebidos, True, System.Text.Encoding.GetEncoding(1252))
-                            stream.WriteLine(linhaArquivo)
-                        End Using
-                    End SyncLock
+                    Try
+                        SyncLock lockArquivoRecebidos
+                            Using stream As New StreamWriter(CaminhoAplicacao & "Recebidos\" & nomeArquivoRecebidos, True, System.Text.Encoding.GetEncoding(1252))
+                                stream.WriteLine(linhaArquivo)
+                            End Using
+                        End SyncLock
+                    Catch ex As Exception
+                        Log.GravaLog(ex)
+                    End Try
                 End Sub
             )
         iniciar.Start()
@@ -2420,7 +2434,7 @@ Public Class Online
     End Function
 
     Public Function ReceberListaDigitais(codigo As String, ByRef lista() As String, Optional quantidadeDePacotesPorVez As Integer = 0) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.ReceberListaDigitais
-        Return s_comunicacao.ReceberListaDigitais(lista, 0)
+        Return s_comunicacao.ReceberListaDigitais(lista, quantidadeDePacotesPorVez)
     End Function
 
     Public Function EnviaDigitais(codigo As String, lista() As String) As Comunicacao8x.ResultadoComunicacao Implements IServidorComunicacao.EnviaDigitais
