@@ -21,7 +21,7 @@ Public Class BobinaTestes
         Directory.CreateDirectory(Path.Combine(dispositivos, "127.0.0.1"))
         File.WriteAllText(Path.Combine(dispositivos, "127.0.0.1", "status.txt"), "Impressora=Pouco papel")
 
-        Dim pasta As String = PreparaEquipamento("1", "IPEquipamento=127.0.0.1", "TipoComunicacao=2", "PortaTCP=3000", "ModoTcp=0")
+        Dim pasta As String = PreparaEquipamento("1", "IPEquipamento=127.0.0.1", "TipoComunicacao=2", "PortaTCP=3000")
         File.WriteAllLines(pasta & "00003.cfg", {"IPEquipamento=127.0.0.3", "TipoComunicacao=2", "PortaTCP=3000", "ModoTcp=0"})
         ListaEquipamentosBobina.Clear()
         ListaEquipamentosBobina.AddRange({1, 3})

@@ -19,7 +19,8 @@ Public Class CadastroDigitaisTestes
     Public Sub DigitalEIncluidaAlteradaEExcluida()
         Dim primeira As stDigital = Digital(1, TiposDeDedos.IndicadorDireito, TiposBiometrias.PrimmeArgos)
         Assert.Equal(ResultadoGravacaoDigital.OK, cadastro.IncluirDigital(primeira))
-        Dim id As Integer = cadastro.RetornaID
+        ' O id novo volta na própria estrutura.
+        Dim id As Integer = primeira.ID
 
         ' 0 e 6 são uma família: o mesmo dedo não entra de novo; outra família entra.
         Assert.Equal(ResultadoGravacaoDigital.DigitalJaExiste, cadastro.IncluirDigital(Digital(1, TiposDeDedos.IndicadorDireito, TiposBiometrias.Henry7x)))

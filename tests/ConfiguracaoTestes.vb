@@ -130,6 +130,13 @@ Public Class ConfiguracaoTestes
         Conclui("CARLOS", "39053344705", "654321", "88")
         Assert.Equal({"ANA;52998224725;123456;77", "CARLOS;39053344705;654321;88"}, Usuarios)
 
+        ' O modo TCP é o da tela em cada operação: o Servidor de antes não fica.
+        formulario.cboMODO_TCP.SelectedIndex = 1
+        formulario.txtIP_SERVIDOR.Text = "127.0.0.1"
+        Clica(formulario.btnRECEBER_LISTA_USUARIOS)
+        Assert.Equal(Comunicacao8x.ModoTcp.Servidor, formulario.objPRISMA.ModoComunicacaoTcp)
+        formulario.cboMODO_TCP.SelectedIndex = 0
+
         ' A exclusão pergunta com uma caixa de mensagem própria: o relógio responde "Sim" nela.
         Dim confirma As New Timer With {.Interval = 200}
         AddHandler confirma.Tick, Sub()
@@ -143,6 +150,7 @@ Public Class ConfiguracaoTestes
         confirma.Dispose()
         Assert.Equal({"CARLOS;39053344705;654321;88"}, Usuarios)
         Assert.Equal(1, formulario.dgvLISTA_USUARIO.Rows.Count)
+        Assert.Equal(Comunicacao8x.ModoTcp.Cliente, formulario.objPRISMA.ModoComunicacaoTcp)
         Clica(formulario.btnCONCLUIR)
         Assert.Contains("SenhaUsuario=123456", File.ReadAllLines(RetornaNomeArquivoConfigs))
     End Sub

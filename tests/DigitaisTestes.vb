@@ -67,13 +67,19 @@ Public Class DigitaisTestes
             formulario.btnAPAGAR_EQUIP.PerformClick()
             Assert.Equal({"77;2;CQ==", "555;1;Bw=="}, File.ReadAllLines(memoria))
             Assert.Equal("2", formulario.lblT_EQUIP.Text)
+
+            ' Um erro na thread da comunicação vira a mensagem do programa.
+            Call New BancoDeDados().RetornaTabela("drop table funcionarios_digitais")
+            Seleciona(formulario.dgvLOCAIS, "77")
+            formulario.btnENVIAR.PerformClick()
+            Assert.Contains("Houve um erro desconhecido durante a comunicação", LogDoTeste())
         End Using
     End Sub
 
     <Fact>
     Public Sub EnvDigEDelDigTratamAsDigitaisDeUmFuncionario()
         CriaBanco(banco)
-        Dim programa As New Programa("PortaTCP=3000", "ModoTcp=0", "ModuloBiometrico=G")
+        Dim programa As New Programa("PortaTCP=3000", "ModuloBiometrico=G")
         Dim memoria As String = Path.Combine(programa.Dispositivo, "digitais.txt")
         File.WriteAllLines(memoria, {"77;2;CQ=="})
 
@@ -93,11 +99,18 @@ Public Class DigitaisTestes
         ConfiguracaoCadastroDigitais = New ConfiguracoesCadastroDigitais With {.QualidadeMinima = 40, .MinimoDigitais = 2}
         Dim amostras As String = Path.Combine(Path.GetDirectoryName(Dispositivo), "scanner", "amostra.txt")
         Directory.CreateDirectory(Path.GetDirectoryName(amostras))
-        File.WriteAllLines(amostras, {"50;AQID", "30;AQID", "80;AQID"})
+        File.WriteAllLines(amostras, {"50;AQID", "30;AQID", "80;AQID", "90;AQID"})
 
         Using formulario As New frmFUNCIONARIO_DIGITAIS
             formulario.Show()
             Dim capturas = Function() CType(Campo(formulario, "_templates"), List(Of Comunicacao8x.TemplateScanner)).Count
+            Dim melhor = Function() CType(Campo(formulario, "_melhorTemplate"), Comunicacao8x.TemplateScanner).Qualidade
+            ' BioMini Adv: a captura espera o dedo numa thread, e só então o botão volta.
+            Dim capturaAdv = Sub(esperadas As Integer)
+                                 formulario.cmdCAPTURAR.PerformClick()
+                                 Assert.False(formulario.cmdCAPTURAR.Enabled)
+                                 Espera(Function() capturas() = esperadas AndAlso formulario.cmdCAPTURAR.Enabled)
+                             End Sub
             Assert.Equal("Bruno", formulario.lblNOME.Text)
 
             ' Leitor Suprema (HenryModeloHamster 0): uma amostra por captura.
@@ -108,7 +121,11 @@ Public Class DigitaisTestes
             formulario.cmdCAPTURAR.PerformClick()
             Assert.Contains("A qualidade da digital (30) é menor que a mínima (40)", LogDoTeste())
             formulario.cmdCAPTURAR.PerformClick()
-            Assert.Equal(80, CType(Campo(formulario, "_melhorTemplate"), Comunicacao8x.TemplateScanner).Qualidade)
+            Assert.Equal(80, melhor())
+            ' Apagada a melhor, a melhor é a das que ficam.
+            formulario.cmdCAPTURAR.PerformClick()
+            formulario.btnAPAGAR_ULTIMA.PerformClick()
+            Assert.Equal(80, melhor())
             formulario.cmdCAP_OK.PerformClick()
             Assert.Equal({"0;22;AQID"}, Digitais(2))
 
@@ -116,18 +133,14 @@ Public Class DigitaisTestes
             Call New BancoDeDados().RetornaTabela("update configs set valor = '1' where nome = 'HenryModeloHamster'")
             File.WriteAllLines(amostras, Enumerable.Repeat("70;BAU=", 8))
             formulario.btnINCLUIR.PerformClick()
-            For Each esperadas As Integer In {1, 2}
-                formulario.cmdCAPTURAR.PerformClick()
-                Espera(Function() capturas() = esperadas)
-            Next
+            capturaAdv(1)
+            capturaAdv(2)
             formulario.btnAPAGAR_ULTIMA.PerformClick()
             Assert.Equal(1, capturas())
             formulario.btnAPAGAR_TODAS.PerformClick()
             Assert.Equal(0, capturas())
-            For Each esperadas As Integer In {1, 2}
-                formulario.cmdCAPTURAR.PerformClick()
-                Espera(Function() capturas() = esperadas)
-            Next
+            capturaAdv(1)
+            capturaAdv(2)
             formulario.cmdCAP_OK.PerformClick()
             Assert.Equal({"0;22;AQID", "1;22;BAU="}, Digitais(2))
             Assert.Equal(2, formulario.dgvGRADE.Rows.Count)
@@ -140,6 +153,17 @@ Public Class DigitaisTestes
             formulario.optEXC_TODAS.Checked = True
             formulario.btnEXC_OK.PerformClick()
             Assert.Empty(Digitais(2))
+
+            ' A face alterada continua face (10).
+            Call New BancoDeDados().RetornaTabela("insert into funcionarios_digitais (funcionario_id, template, dedo, tipo_biometria) values (2, X'07', 10, 22)")
+            Chama(formulario, "Atualiza_Grade")
+            formulario.dgvGRADE.CurrentCell = formulario.dgvGRADE.Rows(0).Cells("dedo_nome")
+            formulario.btnALTERAR.PerformClick()
+            File.WriteAllLines(amostras, Enumerable.Repeat("70;BAU=", 4))
+            capturaAdv(1)
+            capturaAdv(2)
+            formulario.cmdCAP_OK.PerformClick()
+            Assert.Equal({"10;22;BAU="}, Digitais(2))
         End Using
     End Sub
 

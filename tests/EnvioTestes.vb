@@ -33,8 +33,11 @@ Public Class EnvioTestes
         Dim semCfg As New Programa()
         Assert.Contains("Arquivo de configurações não encontrado", semCfg.Executa("env 2 1 127.0.0.1 data"))
         Assert.Contains("Arquivo de configurações não encontrado", semCfg.Executa("rec 2 1 127.0.0.1 batidas"))
+        ' Horários e acionamentos também são agendamentos: sem janela.
+        Assert.Contains("Arquivo de configurações não encontrado", semCfg.Executa("env 2 1 127.0.0.1 horarios"))
 
-        Dim semEquipamento As New Programa("PortaTCP=3000", "ModoTcp=0", "UltimoNSR=0")
+        ' Sem ModoTcp no .cfg, o modo é Cliente.
+        Dim semEquipamento As New Programa("PortaTCP=3000", "UltimoNSR=0")
         semEquipamento.Grava("fun_sai.txt", Linha("Ana", "111", "12", "IS"))
         Directory.Delete(semEquipamento.Dispositivo)
         Dim naoConectou As String = RetornaMensagemResultadoConectar(Comunicacao8x.ResultadoConectar.ErroNaoConectou)

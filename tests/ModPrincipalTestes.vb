@@ -14,6 +14,7 @@ Public Class ModPrincipalTestes
         Assert.False(ValidarCnpj("00000000000000"))
 
         Assert.True(CeiValido("11.223.34455/63"))
+        Assert.True(CeiValido("10.000.00000/30"))
         Assert.False(CeiValido("112233445564"))
         Assert.False(CeiValido("1122334455"))
 

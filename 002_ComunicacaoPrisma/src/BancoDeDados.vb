@@ -109,12 +109,15 @@ Public Class BancoDeDados
     End Function
 	
     ''' <summary>
-    ''' Matches the name case-insensitively and returns "" when no row matches or the value is null.
+    ''' Matches the name case-insensitively (ucase on Access, upper on SQL Server and Oracle) and returns ""
+    ''' when no row matches or the value is null.
     ''' </summary>
     Public Function CarregaConfig(ByVal nome As String) As String
         Dim dt As New DataTable
         Dim parametro As String = ""
-        dt = RetornaConexao.RetornaTabela("select valor from configs where ucase(nome) = '" & nome.ToUpper.Replace("'", "''") & "'", 0)
+        Dim conexao As Secullum.DBA.IDBConnection = RetornaConexao()
+        Dim maiusculas As String = If(TypeOf conexao Is Secullum.DBA.clsACCESS, "ucase", "upper")
+        dt = conexao.RetornaTabela("select valor from configs where " & maiusculas & "(nome) = '" & nome.ToUpper.Replace("'", "''") & "'", 0)
         If dt.Rows.Count > 0 Then
             If Not IsDBNull(dt.Rows(0)(0)) Then parametro = dt.Rows(0)(0).ToString
         End If

@@ -114,7 +114,7 @@ Public Class CadastroDigitais
         End With
     End Sub
 
-    Public Function IncluirDigital(ByVal DadosDigital As stDigital) As ResultadoGravacaoDigital
+    Public Function IncluirDigital(ByRef DadosDigital As stDigital) As ResultadoGravacaoDigital
         Try
             Dim db As New BancoDeDados
             Dim dbConnection As Secullum.DBA.IDBConnection = db.RetornaConexao

@@ -122,7 +122,7 @@ Public Class frmBOBINA
             objPRISMA.Usuario = RetornaValorConfig("Usuario")
             objPRISMA.SenhaUsuario = RetornaValorConfig("SenhaUsuario")
 
-            Dim modo As ModoTcp = CByte(RetornaValorConfig("ModoTcp"))
+            Dim modo As ModoTcp = CByte(Val(RetornaValorConfig("ModoTcp")))
             If modo = ModoTcp.Servidor Then
                 objPRISMA.ModoComunicacaoTcp = modo
                 objPRISMA.IpServidor = RetornaValorConfig("IpServidor")

@@ -184,12 +184,10 @@ Partial Public Class frmCONFIG
             ' SelectedValue is read through Invoke so the combo is accessed on the UI thread.
             Invoke(Sub() modoTcpSelecionado = cboMODO_TCP.SelectedValue)
 
-            ' Only Servidor mode sets the TCP mode and server IP on objPRISMA. Other modes leave
-            ' those properties as they were.
-            If modoTcpSelecionado = ModoTcp.Servidor Then
-                objPRISMA.ModoComunicacaoTcp = ModoTcp.Servidor
-                objPRISMA.IpServidor = txtIP_SERVIDOR.Text
-            End If
+            ' objPRISMA lives as long as the form, so the TCP mode and server IP are set on every
+            ' call: a mode chosen earlier must not stay behind.
+            objPRISMA.ModoComunicacaoTcp = modoTcpSelecionado
+            objPRISMA.IpServidor = txtIP_SERVIDOR.Text
 
             dadosUsuario.Nome = dgvLISTA_USUARIO.CurrentRow.Cells("Nome").Value
             dadosUsuario.CPF = dgvLISTA_USUARIO.CurrentRow.Cells("Cpf").Value

@@ -526,10 +526,8 @@ Partial Public Class frmCONFIG
         objPRISMA.Usuario = txtUSUARIO.Text
         objPRISMA.SenhaUsuario = txtSENHA_USUARIO.Text
 
-        If cboMODO_TCP.SelectedValue = Comunicacao8x.ModoTcp.Servidor Then
-            objPRISMA.ModoComunicacaoTcp = Comunicacao8x.ModoTcp.Servidor
-            objPRISMA.IpServidor = txtIP_SERVIDOR.Text
-        End If
+        objPRISMA.ModoComunicacaoTcp = cboMODO_TCP.SelectedValue
+        objPRISMA.IpServidor = txtIP_SERVIDOR.Text
 
     End Sub
 

@@ -66,10 +66,10 @@ Public Class frmDIGITAIS
         senhaUsuario = RetornaValorConfig("SenhaUsuario")
 
         Dim modo As Comunicacao8x.ModoTcp
-        ' With no ModoTcp key, modo keeps its default value. A value that is not a number makes
-        ' CByte throw.
+        ' With no ModoTcp key, modo keeps its default value, as it does for a value that is not a
+        ' number.
         If Not String.IsNullOrEmpty(RetornaValorConfig("ModoTcp")) Then
-            modo = CByte(RetornaValorConfig("ModoTcp"))
+            modo = CByte(Val(RetornaValorConfig("ModoTcp")))
         End If
 
         ' Only AguardandoConexao is stored. In every other mode, ExecutaComunicacao leaves the
@@ -537,6 +537,9 @@ Public Class frmDIGITAIS
 
                                                     End If
 
+                                                Catch ex As Exception
+                                                    GravaErro(ex)
+                                                    Mensagem("Houve um erro desconhecido durante a comunicação. Consulte o log de erros para maiores detalhes.", MsgBoxStyle.Critical)
                                                 Finally
                                                     ' Runs even when connecting failed or the task
                                                     ' threw, so every run leaves the device

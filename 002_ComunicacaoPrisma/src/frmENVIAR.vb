@@ -93,7 +93,7 @@ Public Class frmENVIAR
 
         ' The stored value is converted to the enum as a number. Only Servidor mode is kept;
         ' otherwise m_modoTcp keeps its default.
-        Dim modoTcp = CType(RetornaValorConfig("ModoTcp"), Secullum.Com8x.Comunicacao8x.ModoTcp)
+        Dim modoTcp = CType(Val(RetornaValorConfig("ModoTcp")), Secullum.Com8x.Comunicacao8x.ModoTcp)
         If modoTcp = Secullum.Com8x.Comunicacao8x.ModoTcp.Servidor Then
             m_modoTcp = modoTcp
             m_ipServidor = RetornaValorConfig("IpServidor")
@@ -637,7 +637,7 @@ Public Class frmENVIAR
             ' verificando se existe pacotes faltando ser enviado
             If qnt_funcionarios <> 0 Then
 
-                AtualizaMensagemStatus(String.Format(msg, i - qnt_funcionarios, funcionarios.Count))
+                AtualizaMensagemStatus(String.Format(msg, i, funcionarios.Count))
 
                 ' faz o envio
                 If ComunicarPeloServicoOnline Then

@@ -143,7 +143,7 @@ Public Class frmENVIA_DIGITAL
         senhaUsuario = RetornaValorConfig("SenhaUsuario")
 
         'Resgata o modo de comunicação TCP
-        Dim modoTcp As Comunicacao8x.ModoTcp = CByte(RetornaValorConfig("ModoTcp"))
+        Dim modoTcp As Comunicacao8x.ModoTcp = CByte(Val(RetornaValorConfig("ModoTcp")))
         ' With any other mode, m_modoTcp and m_ipServidor keep their defaults, and the object's
         ' own TCP mode is left alone.
         If (modoTcp = Comunicacao8x.ModoTcp.Servidor) Then

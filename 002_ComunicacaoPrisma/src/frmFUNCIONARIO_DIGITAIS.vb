@@ -91,16 +91,23 @@ Public Class frmFUNCIONARIO_DIGITAIS
         ' synchronous FazCaptura path.
         If tipoBiometriaBanco = HENRY_BIOMINI_ADV Then
             ' The BioMini Adv capture blocks until a finger is read, so it runs on its own thread.
-            ' Every control access in it goes through Me.Invoke.
-            Dim threadCaputura As New System.Threading.Thread(Sub() CapturarBioMiniAdv())
+            ' Every control access in it goes through Me.Invoke, and the button is enabled again
+            ' when the thread ends. A form closed meanwhile has nothing left to show the capture on.
+            Dim threadCaputura As New System.Threading.Thread(Sub()
+                                                                  Try
+                                                                      CapturarBioMiniAdv()
+                                                                      Me.Invoke(Sub() cmdCAPTURAR.Enabled = True)
+                                                                  Catch ex As Exception When IsDisposed
+                                                                  End Try
+                                                              End Sub)
             threadCaputura.Start()
+            Exit Sub
         Else
             FazCaptura()
         End If
 
         ' Tag is cleared by LimparDigitais. While Tag is Nothing, the button is enabled again as
-        ' soon as this handler returns. For BioMini Adv that happens while the capture thread may
-        ' still be running.
+        ' soon as this handler returns.
         If cmdCAPTURAR.Tag Is Nothing Then
             cmdCAPTURAR.Enabled = True
         End If
@@ -278,6 +285,12 @@ Public Class frmFUNCIONARIO_DIGITAIS
 
     Private Sub ListaDigitais()
 
+        ' The entries of the previous list are disposed, with the bold font of each quality.
+        For Each controle As Control In pnlDIG_CAPS.Controls.Cast(Of Control).ToArray
+            Dim fonte As Font = controle.Font
+            controle.Dispose()
+            If fonte IsNot pnlDIG_CAPS.Font Then fonte.Dispose()
+        Next
         pnlDIG_CAPS.Controls.Clear()
 
         For j As Integer = 0 To _templates.Count - 1
@@ -341,6 +354,8 @@ Public Class frmFUNCIONARIO_DIGITAIS
 
         Else
 
+            ' The best of the samples left, the latest one on a tie, as AdicionaDigital chooses it.
+            _melhorTemplate = _templates.OrderBy(Function(t) t.Qualidade).Last
             ListaDigitais()
 
         End If
@@ -578,9 +593,9 @@ Public Class frmFUNCIONARIO_DIGITAIS
             'Captura o item da grid utilizado para alterar
             row = dgvGRADE.CurrentRow()
 
-            ' The first character of dedo_nome is taken as the finger letter. SalvaDigital
+            ' The finger letter comes from the row's dedo, "Face" (10) included. SalvaDigital
             ' subtracts 65 from it.
-            _dedo = CChar(row.Cells("dedo_nome").Value.ToString())
+            _dedo = Chr(CInt(row.Cells("dedo").Value) + 65)
 
             'Carrega a digital da base de dados
             dig.LocalizarDigital(CInt(row.Cells("ID").Value), tmpDig)

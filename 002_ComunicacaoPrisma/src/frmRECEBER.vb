@@ -72,7 +72,7 @@ Public Class frmRECEBER
         usuario = RetornaValorConfig("Usuario")
         senhaUsuario = RetornaValorConfig("SenhaUsuario")
 
-        Dim modo As ModoTcp = CByte(RetornaValorConfig("ModoTcp"))
+        Dim modo As ModoTcp = CByte(Val(RetornaValorConfig("ModoTcp")))
         If modo = ModoTcp.Servidor Then
             ' Only server mode stores the mode and server IP. Otherwise m_modoTcp keeps its
             ' default.
@@ -247,6 +247,7 @@ Public Class frmRECEBER
                             End Function, abortar)
 
                         If abortar Then Return
+                        If resultado = ResultadoComunicacao.Sucesso Then Exit For
                     Else
                         resultado = objPRISMA.RecebeRegistros(tamanhoPacote, _ultimoRegistroLido + 1, _tipoRecebimento, limparLeitoraDoEquipamento, registrosDoPacote, existemMaisRegistros, ValidarCrc)
 

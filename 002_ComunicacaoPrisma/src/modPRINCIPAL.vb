@@ -532,7 +532,8 @@ Module modPRINCIPAL
     Public Function Mensagem(ByVal msg As String, ByVal estilo As MsgBoxStyle) As MsgBoxResult
 
         If Configs.BatidasAutomatico = True Or
-            Configs.FuncionariosAutomatico = True Or Configs.DataAutomatico = True Then
+            Configs.FuncionariosAutomatico = True Or Configs.DataAutomatico = True Or
+            Configs.HorariosAutomatico = True Or Configs.AcionamentosAutomatico = True Then
 
             GravaLog(msg)
             Return MsgBoxResult.Ok
@@ -739,7 +740,8 @@ Module modPRINCIPAL
 
         x = CInt((x + y).ToString("0#").Substring(1, 1))
 
-        Return If(digito = (10 - x), True, False)
+        ' With x = 0 the check digit is 0, not 10.
+        Return If(digito = (10 - x) Mod 10, True, False)
 
     End Function
 
