@@ -111,14 +111,14 @@ Public Class Online
 
     Public Sub New(CaminhoDaAplicacao As String)
         Try
-            Dim alterar As String
-            alterar = My.Computer.Registry.GetValue("HKEY_USERS\.DEFAULT\Control Panel\International", "sShortDate", Nothing).ToString()
+            Dim formatoData As String
+            formatoData = My.Computer.Registry.GetValue("HKEY_USERS\.DEFAULT\Control Panel\International", "sShortDate", Nothing).ToString()
             'Verifica se data abreviada está com 'm' minúsculo
 
-            If alterar.IndexOf("m"c) = -1 Then
+            If formatoData.IndexOf("m"c) = -1 Then
             Else
-                alterar = alterar.Replace("m"c, "M"c)
-                My.Computer.Registry.SetValue("HKEY_USERS\.DEFAULT\Control Panel\International", "sShortDate", alterar)
+                formatoData = formatoData.Replace("m"c, "M"c)
+                My.Computer.Registry.SetValue("HKEY_USERS\.DEFAULT\Control Panel\International", "sShortDate", formatoData)
             End If
 
             CaminhoAplicacao = CaminhoDaAplicacao
@@ -315,10 +315,9 @@ Public Class Online
             d.SalvarConfig(RODANDO_SERVICO, "False")
 
             ImportarRegistros()
-            Dim v As Boolean
             For Each Equipamento As sEquipamento In equipamentos
                 If Equipamento.Tipo = TEquipamento.Henry7x Then
-                    v = oKernel.RemoveCard(Equipamento.ThreadIndex)
+                    oKernel.RemoveCard(Equipamento.ThreadIndex)
                 ElseIf Equipamento.Tipo = TEquipamento.Inner Then
                     oInner.Parar()
                 ElseIf Equipamento.Tipo = TEquipamento.EquipamentoGenerico Then
@@ -357,7 +356,7 @@ Public Class Online
         Try
             If equipamentos(IndiceEquipamento).Tipo = TEquipamento.Henry7x Then
                 oKernel.SetConectado(equipamentos(IndiceEquipamento).ThreadIndex, False)
-                Dim v As Boolean = oKernel.RemoveCard(equipamentos(IndiceEquipamento).ThreadIndex)
+                oKernel.RemoveCard(equipamentos(IndiceEquipamento).ThreadIndex)
                 equipamentos(IndiceEquipamento).Conectado = False
             ElseIf equipamentos(IndiceEquipamento).Tipo = TEquipamento.EquipamentoGenerico Then
                 equipamentos(IndiceEquipamento).ComunicacaoEquipamento.PararOnline()
@@ -371,7 +370,7 @@ Public Class Online
     Private Function ProcessaAcesso(matricula As String, saida As Boolean, master As Boolean, equipamento As String, funcao As Byte, teclado As Boolean, datahora As Date, Optional acessoVisualizador As Boolean = False) As sResposta
         Dim r As New sResposta
         Dim retornado As Boolean = False
-        Dim indice_equip As Integer = RetornaIndiceEquipamento(equipamento.ToString)
+        Dim indice_equip As Integer = RetornaIndiceEquipamento(equipamento)
         If Not usar_datahora_equips Then
             datahora = DateTime.Now
         End If
@@ -383,13 +382,13 @@ Public Class Online
         End If
 
         r.Negado = Not oPonto4.ConsultaAcessoFuncionario(matricula, saida, master, idEquipamento, funcao, teclado, r.Mensagem, datahora)
-        Dim adad As New DadosAcessoOnline
-        adad.NIdentificador = matricula
-        adad.Data = datahora
-        adad.Hora = datahora.ToString("HH:mm")
-        adad.Mensagem = r.Mensagem
-        adad.Negado = r.Negado
-        adad.EquipamentoId = idEquipamento
+        Dim acesso As New DadosAcessoOnline
+        acesso.NIdentificador = matricula
+        acesso.Data = datahora
+        acesso.Hora = datahora.ToString("HH:mm")
+        acesso.Mensagem = r.Mensagem
+        acesso.Negado = r.Negado
+        acesso.EquipamentoId = idEquipamento
 
         If (r.Negado And r.Mensagem = " Falha processo    do servidor  ") Then
             Dim reconectarBanco As New Thread(AddressOf ReconectarBancoDeDados)
@@ -417,7 +416,7 @@ Public Class Online
         End If
 
         If acessoVisualizador OrElse Not retornado Then
-            InformarAcessoOnline(adad)
+            InformarAcessoOnline(acesso)
         End If
 
         tmrImportar.Stop()
@@ -429,18 +428,18 @@ Public Class Online
         GravaGiro(EquipamentoCodigo, equipamentos(RetornaIndiceEquipamento(EquipamentoCodigo)).RegistroPendente.Saida)
     End Sub
     Private Sub GravaGiro(EquipamentoCodigo As String, Saida As Boolean)
-        Dim adad As New DadosAcessoOnline
+        Dim acesso As New DadosAcessoOnline
 
         Dim indice_equip As Integer = RetornaIndiceEquipamento(EquipamentoCodigo)
         If Not String.IsNullOrEmpty(equipamentos(indice_equip).RegistroPendente.Matricula) Then
-            adad.NIdentificador = equipamentos(indice_equip).RegistroPendente.Matricula
-            adad.Mensagem = equipamentos(indice_equip).RegistroPendente.Mensagem
-            adad.Data = equipamentos(indice_equip).RegistroPendente.Data
-            adad.Hora = equipamentos(indice_equip).RegistroPendente.Hora
-            adad.EquipamentoId = equipamentos(indice_equip).ID
-            adad.Negado = False
+            acesso.NIdentificador = equipamentos(indice_equip).RegistroPendente.Matricula
+            acesso.Mensagem = equipamentos(indice_equip).RegistroPendente.Mensagem
+            acesso.Data = equipamentos(indice_equip).RegistroPendente.Data
+            acesso.Hora = equipamentos(indice_equip).RegistroPendente.Hora
+            acesso.EquipamentoId = equipamentos(indice_equip).ID
+            acesso.Negado = False
 
-            InformarAcessoOnline(adad)
+            InformarAcessoOnline(acesso)
             InsereRegistro(equipamentos(indice_equip).RegistroPendente.Data, equipamentos(indice_equip).RegistroPendente.Hora, equipamentos(indice_equip).RegistroPendente.Matricula, equipamentos(indice_equip).ID, Saida, equipamentos(indice_equip).RegistroPendente.Funcao)
         End If
         equipamentos(indice_equip).RegistroPendente = New sRegistro
@@ -460,7 +459,6 @@ Public Class Online
         Dim flagNegado As STipoNegado
         Dim t As Integer
         Dim i As Integer
-        Dim fErroFlagNegado As Boolean
         Dim indice_equip As Integer
         Dim arquivoBatidas As New ArquivoBatidas
         indice_equip = RetornaIndiceEquipamento(pThreadIndex)
@@ -483,7 +481,7 @@ Public Class Online
                         End If
                         i += 1
                     End While
-                    fErroFlagNegado = oKernel.ApagaUltimoPacote(pThreadIndex)
+                    oKernel.ApagaUltimoPacote(pThreadIndex)
                 End While
             End If
             arquivoBatidas.Salvar()
@@ -838,7 +836,6 @@ Public Class Online
             SyncLock lockRegistros
                 oREGS.ImportaBatidas(True)
                 SalvarRejeitados()
-                oREGS = Nothing
                 oREGS = New Ponto4DLL.clsREGS_OFFLINE
             End SyncLock
         Catch ex As Exception
@@ -1595,7 +1592,7 @@ Public Class Online
                                                    InformaProgresso("Listando digitais", 0, 0)
                                                    quant = oKernel.Bio_UsuariosQuant(equipamentos(IndiceEquipamento).ThreadIndex)
                                                    If quant <> 0 Then
-                                                       For i As Integer = 1 To 5
+                                                       For i As Integer = 1 To N_TENTATIVAS
                                                            If _cancelouComu Then Exit For
                                                            If oKernel.Bio_RecListaUsuarios(equipamentos(IndiceEquipamento).ThreadIndex) Then
                                                                Do While Not _cancelouComu
@@ -1604,7 +1601,7 @@ Public Class Online
                                                                    dados.Rows.Add(TemplateID, pis, dedo, master)
                                                                Loop
                                                                Exit For
-                                                           ElseIf i = 5 Then
+                                                           ElseIf i = N_TENTATIVAS Then
                                                                r.Erro = True
                                                                r.Mensagem = "Não foi possível conectar ao equipamento"
                                                                Exit For
@@ -1692,7 +1689,7 @@ Public Class Online
                                                        i += 1
                                                        InformaProgresso(String.Format("Recebendo digital {0} de {1}", i, Lista.Rows.Count), i, Lista.Rows.Count)
 
-                                                       For j As Integer = 1 To 5
+                                                       For j As Integer = 1 To N_TENTATIVAS
                                                            val = oKernel.Bio_RecTemplate(equipamentos(IndiceEquipamento).ThreadIndex, linha("template_codigo").ToString)
 
                                                            If String.IsNullOrEmpty(val) Then
@@ -1730,7 +1727,7 @@ Public Class Online
                                                    Dim r As New RespostaComunicacao With {.Erro = False, .Mensagem = "Comunicação concluída com êxito"}
                                                    Dim i As Integer = 0
                                                    Dim template() As Byte
-                                                   Dim viky As New StringBuilder
+                                                   Dim sb As New StringBuilder
                                                    Dim sn_id As String = ""
                                                    Dim v As String = ""
                                                    Dim digiCadastrada As Boolean
@@ -1743,10 +1740,10 @@ Public Class Online
                                                        i += 1
                                                        InformaProgresso(String.Format("Enviando digital {0} de {1}", i, Lista.Rows.Count), i, Lista.Rows.Count)
                                                        template = linha("template")
-                                                       viky.Length = 0
+                                                       sb.Length = 0
 
                                                        For j As Integer = 0 To template.Length - 1
-                                                           viky.Append(Chr(template(j)))
+                                                           sb.Append(Chr(template(j)))
                                                        Next
 
                                                        'inserir usuario
@@ -1777,7 +1774,7 @@ Public Class Online
                                                            'se o usuario ja possui digitais cadastradas, apaga-as
                                                            If digiCadastrada Then
 
-                                                               For k As Integer = 1 To 5
+                                                               For k As Integer = 1 To N_TENTATIVAS
                                                                    If _cancelouComu Then
                                                                        oKernel.EndLargeTransfer(equipamentos(IndiceEquipamento).ThreadIndex)
                                                                        Return r
@@ -1787,7 +1784,7 @@ Public Class Online
                                                                        Exit For
                                                                    End If
 
-                                                                   If k = 5 Then
+                                                                   If k = N_TENTATIVAS Then
                                                                        r.Erro = True
                                                                        r.Mensagem = "Houve um erro ao apagar as digitais da pessoa '" & CStr(linha("n_identificador")) & "'."
                                                                        oKernel.EndLargeTransfer(equipamentos(IndiceEquipamento).ThreadIndex)
@@ -1805,10 +1802,10 @@ Public Class Online
                                                            objHAMSTER = New Hamster()
                                                        End If
 
-                                                       v = objHAMSTER.SetUser(viky.ToString, linha("n_identificador").ToString, linha("master"))
+                                                       v = objHAMSTER.SetUser(sb.ToString, linha("n_identificador").ToString, linha("master"))
                                                        UsuarioTamanhoHenry = 0
 
-                                                       For j As Integer = 1 To 5
+                                                       For j As Integer = 1 To N_TENTATIVAS
                                                            If _cancelouComu Then
                                                                oKernel.EndLargeTransfer(equipamentos(IndiceEquipamento).ThreadIndex)
                                                                Return r
@@ -1829,7 +1826,7 @@ Public Class Online
                                                            Exit For
                                                        End If
 
-                                                       For j As Integer = 1 To 5
+                                                       For j As Integer = 1 To N_TENTATIVAS
                                                            If _cancelouComu Then
                                                                oKernel.EndLargeTransfer(equipamentos(IndiceEquipamento).ThreadIndex)
                                                                Return r
@@ -1840,7 +1837,7 @@ Public Class Online
                                                                Exit For
                                                            End If
 
-                                                           If j = 5 Then
+                                                           If j = N_TENTATIVAS Then
                                                                r.Erro = True
                                                                r.Mensagem = "Houve um erro ao enviar a digital '" & linha("n_identificador").ToString & "'."
                                                                oKernel.EndLargeTransfer(equipamentos(IndiceEquipamento).ThreadIndex)
@@ -2231,7 +2228,7 @@ Public Class Online
     End Sub
 
     Private Sub SalvarRecebidos(linhaArquivo As String)
-        Dim iniciar As New Threading.Thread(
+        Dim thr As New Threading.Thread(
                 Sub()
                     Try
                         SyncLock lockArquivoRecebidos
@@ -2244,7 +2241,7 @@ Public Class Online
                     End Try
                 End Sub
             )
-        iniciar.Start()
+        thr.Start()
     End Sub
 
     Private Sub SalvarRejeitados()
@@ -2295,9 +2292,7 @@ Public Class Online
     End Function
 
     Public Function CapturarUmaDigital(templateComparar() As Byte, fazerCadastramento As Boolean) As BiometriaSecullum.TemplateScanner Implements IServidorComunicacao.CapturarUmaDigital
-        Dim resultado As New BiometriaSecullum.TemplateScanner
-
-        resultado = _biometriaSecullum.CapturarUmaDigital(templateComparar, fazerCadastramento)
+        Dim resultado As BiometriaSecullum.TemplateScanner = _biometriaSecullum.CapturarUmaDigital(templateComparar, fazerCadastramento)
 
         If resultado.Imagem IsNot Nothing Then
             Using stream As New MemoryStream()
@@ -2397,8 +2392,7 @@ Public Class Online
                 Return Comunicacao8x.ResultadoConectar.ComunicacaoOnlineJaIniciada
             Else
                 eq.ComunicacaoEquipamento.PausarOnline()
-                Dim result = s_comunicacao.Conectar(eq.ComunicacaoEquipamento.Stream)
-                Return result
+                Return s_comunicacao.Conectar(eq.ComunicacaoEquipamento.Stream)
             End If
         End If
     End Function
