@@ -1,6 +1,60 @@
 Partial Class frmCONFIG
     Inherits System.Windows.Forms.Form
 
+    Friend WithEvents lblSTATUS As System.Windows.Forms.Label
+    Friend WithEvents lblTITULO As System.Windows.Forms.Label
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents btnCANCELAR As Galnelia.ControlsNet.secBOTAO
+    Friend WithEvents btnCONCLUIR As Galnelia.ControlsNet.secBOTAO
+    Friend WithEvents tcCONFIGS As System.Windows.Forms.TabControl
+    Friend WithEvents tabCOMUNICACAO As System.Windows.Forms.TabPage
+    Friend WithEvents cboTIPO_COMUNICACAO As Galnelia.ControlsNet.secCOMBOBOX
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtIP As Galnelia.ControlsNet.secTEXT
+    Friend WithEvents txtDNS As Galnelia.ControlsNet.secTEXT
+    Friend WithEvents txtGATEWAY As Galnelia.ControlsNet.secTEXT
+    Friend WithEvents txtMASCARA As Galnelia.ControlsNet.secTEXT
+    Friend WithEvents lblDNS As System.Windows.Forms.Label
+    Friend WithEvents lblGATEWAY As System.Windows.Forms.Label
+    Friend WithEvents lblMASCARA As System.Windows.Forms.Label
+    Friend WithEvents lblIP As System.Windows.Forms.Label
+    Friend WithEvents lblPORTA As System.Windows.Forms.Label
+    Friend WithEvents txtPORTA As Galnelia.ControlsNet.secTEXT
+    Friend WithEvents btnENVIAR As Galnelia.ControlsNet.secFLATBOTAO
+    Friend WithEvents btnRECEBER As Galnelia.ControlsNet.secFLATBOTAO
+    Friend WithEvents tabGERAL As System.Windows.Forms.TabPage
+    Friend WithEvents cboTIPO_CORTE As Galnelia.ControlsNet.secCOMBOBOX
+    Friend WithEvents lblTipoCorte As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents chkSTATUS_ON As System.Windows.Forms.CheckBox
+    Friend WithEvents txtNUMERO As Galnelia.ControlsNet.secTEXT
+    Friend WithEvents nudVOLUME As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblVOLUME As System.Windows.Forms.Label
+    Friend WithEvents chkEVENTOS_ON As System.Windows.Forms.CheckBox
+    Friend WithEvents lblTIPO_CORTE As System.Windows.Forms.Label
+    Friend WithEvents txtMSG_DISPLAY As Galnelia.ControlsNet.secTEXT
+    Friend WithEvents chkGER_INTELIGENTE As System.Windows.Forms.CheckBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents txtSENHA As Galnelia.ControlsNet.secTEXT
+    Friend WithEvents cboLAYOUT_TECLADO As Galnelia.ControlsNet.secCOMBOBOX
+    Friend WithEvents Label13 As Label
+    Friend WithEvents lblSerial As System.Windows.Forms.Label
+    Friend WithEvents txtSERIAL_REP As Galnelia.ControlsNet.secTEXT
+    Friend WithEvents lblMAC As System.Windows.Forms.Label
+    Friend WithEvents txtMAC As Galnelia.ControlsNet.secTEXT
+    Friend WithEvents cboVELOCIDADE_SERIAL As Galnelia.ControlsNet.secCOMBOBOX
+    Friend WithEvents Label16 As Label
+    Friend WithEvents chkCONEXAO_SEGURA As System.Windows.Forms.CheckBox
+    Friend WithEvents txtIP_CONEXAO_SEGURA As Galnelia.ControlsNet.secTEXT
+    Friend WithEvents tabBIOMETRIA As TabPage
+    Friend WithEvents trkBIO_SENSIBILIDADE As TrackBar
+    Friend WithEvents lblBIO_SENSIBILIDADE As Label
+    Friend WithEvents Label32 As Label
+    Friend WithEvents lblBIO_MIN_QUALIDADE As Label
+    Friend WithEvents Label26 As Label
+    Friend WithEvents trkBIO_MIN_QUALIDADE As TrackBar
+    Friend WithEvents lblBIO_MODO_RAPIDO As Label
+    Friend WithEvents Label22 As Label
     Friend WithEvents trkBIO_MODO_RAPIDO As System.Windows.Forms.TrackBar
     Friend WithEvents lblBIO_QUALIDADE As System.Windows.Forms.Label
     Friend WithEvents Label24 As System.Windows.Forms.Label
