@@ -165,7 +165,7 @@ Partial Public Class frmCONFIG
         End If
 
         Dim resConectar As ResultadoConectar
-        Dim resTipoCom As ResultadoComunicacao
+        Dim resultado As ResultadoComunicacao
         Dim dadosUsuario As New DadosUsuarioHexa
 
         Try
@@ -212,11 +212,11 @@ Partial Public Class frmCONFIG
 
             End If
 
-            resTipoCom = objPRISMA.ExcluirUsuario(dadosUsuario)
+            resultado = objPRISMA.ExcluirUsuario(dadosUsuario)
 
-            If resTipoCom <> ResultadoComunicacao.Sucesso Then
+            If resultado <> ResultadoComunicacao.Sucesso Then
 
-                Mensagem(RetornaMensagemResultadoComunicacao(resTipoCom), MsgBoxStyle.Critical)
+                Mensagem(RetornaMensagemResultadoComunicacao(resultado), MsgBoxStyle.Critical)
 
             Else
 

@@ -138,15 +138,15 @@ Public Class frmDIGITAIS
 
                                Dim retorno As Comunicacao8x.ResultadoComunicacao
 
-                               Dim ehServidor As Boolean
+                               Dim erroServidor As Boolean
 
                                If ComunicarPeloServicoOnline Then
-                                   retorno = ExecutarNoServidor(Function() ServicoOnline.ReceberListaDigitais(Configs.Numero, lista, tamanhoPacote), ehServidor)
+                                   retorno = ExecutarNoServidor(Function() ServicoOnline.ReceberListaDigitais(Configs.Numero, lista, tamanhoPacote), erroServidor)
                                Else
                                    retorno = objPRISMA.ReceberListaDigitais(lista, tamanhoPacote)
                                End If
 
-                               If Not ehServidor Then
+                               If Not erroServidor Then
 
                                    If retorno <> Comunicacao8x.ResultadoComunicacao.Sucesso Then
 
@@ -251,15 +251,15 @@ Public Class frmDIGITAIS
         ExecutaComunicacao(Sub()
 
                                Dim retorno As Comunicacao8x.ResultadoComunicacao
-                               Dim ehServidor As Boolean
+                               Dim erroServidor As Boolean
 
                                If ComunicarPeloServicoOnline Then
-                                   retorno = ExecutarNoServidor(Function() ServicoOnline.EnviaDigitais(Configs.Numero, matricula.ToArray()), ehServidor)
+                                   retorno = ExecutarNoServidor(Function() ServicoOnline.EnviaDigitais(Configs.Numero, matricula.ToArray()), erroServidor)
                                Else
                                    retorno = objPRISMA.EnviaDigitais(matricula.ToArray())
                                End If
 
-                               If Not ehServidor Then
+                               If Not erroServidor Then
 
                                    If retorno = Comunicacao8x.ResultadoComunicacao.Sucesso Then
 
@@ -283,12 +283,12 @@ Public Class frmDIGITAIS
                                        If ComunicarPeloServicoOnline Then
                                            ' The refresh after sending uses 0 here instead of
                                            ' ObterTamanhoDoPacote.
-                                           retorno = ExecutarNoServidor(Function() ServicoOnline.ReceberListaDigitais(Configs.Numero, digitais, 0), ehServidor)
+                                           retorno = ExecutarNoServidor(Function() ServicoOnline.ReceberListaDigitais(Configs.Numero, digitais, 0), erroServidor)
                                        Else
                                            retorno = objPRISMA.ReceberListaDigitais(digitais, 0)
                                        End If
 
-                                       If Not ehServidor Then
+                                       If Not erroServidor Then
 
                                            If retorno <> Comunicacao8x.ResultadoComunicacao.Sucesso Then
 
@@ -325,15 +325,15 @@ Public Class frmDIGITAIS
         ExecutaComunicacao(Sub()
 
                                Dim retorno As Comunicacao8x.ResultadoComunicacao
-                               Dim ehServidor As Boolean
+                               Dim erroServidor As Boolean
 
                                If ComunicarPeloServicoOnline Then
-                                   retorno = ExecutarNoServidor(Function() ServicoOnline.RecebeDigitais(Configs.Numero, matricula.ToArray()), ehServidor)
+                                   retorno = ExecutarNoServidor(Function() ServicoOnline.RecebeDigitais(Configs.Numero, matricula.ToArray()), erroServidor)
                                Else
                                    retorno = objPRISMA.RecebeDigitais(matricula.ToArray())
                                End If
 
-                               If Not ehServidor AndAlso retorno <> Comunicacao8x.ResultadoComunicacao.Sucesso Then
+                               If Not erroServidor AndAlso retorno <> Comunicacao8x.ResultadoComunicacao.Sucesso Then
 
                                    Mensagem(RetornaMensagemResultadoComunicacao(retorno), MsgBoxStyle.Critical)
 
@@ -368,15 +368,15 @@ Public Class frmDIGITAIS
         ExecutaComunicacao(Sub()
 
                                Dim retorno As Comunicacao8x.ResultadoComunicacao
-                               Dim ehServidor As Boolean
+                               Dim erroServidor As Boolean
 
                                If ComunicarPeloServicoOnline Then
-                                   retorno = ExecutarNoServidor(Function() ServicoOnline.ApagarDigitais(Configs.Numero, matricula.ToArray()), ehServidor)
+                                   retorno = ExecutarNoServidor(Function() ServicoOnline.ApagarDigitais(Configs.Numero, matricula.ToArray()), erroServidor)
                                Else
                                    retorno = objPRISMA.ApagarDigitais(matricula.ToArray())
                                End If
 
-                               If Not ehServidor Then
+                               If Not erroServidor Then
 
                                    If retorno <> Comunicacao8x.ResultadoComunicacao.Sucesso Then
 
@@ -391,12 +391,12 @@ Public Class frmDIGITAIS
                                    If sucesso Then
 
                                        If ComunicarPeloServicoOnline Then
-                                           retorno = ExecutarNoServidor(Function() ServicoOnline.ReceberListaDigitais(Configs.Numero, digitais, 0), ehServidor)
+                                           retorno = ExecutarNoServidor(Function() ServicoOnline.ReceberListaDigitais(Configs.Numero, digitais, 0), erroServidor)
                                        Else
                                            retorno = objPRISMA.ReceberListaDigitais(digitais, 0)
                                        End If
 
-                                       If Not ehServidor Then
+                                       If Not erroServidor Then
 
                                            If retorno <> Comunicacao8x.ResultadoComunicacao.Sucesso Then
 
@@ -517,13 +517,13 @@ Public Class frmDIGITAIS
                                                     End If
 
                                                     Dim retorno As Comunicacao8x.ResultadoConectar
-                                                    Dim ehServidor As Boolean
+                                                    Dim erroServidor As Boolean
 
-                                                    retorno = Conectar(objPRISMA, ehServidor)
+                                                    retorno = Conectar(objPRISMA, erroServidor)
 
-                                                    ' When ehServidor comes back True, no message is
+                                                    ' When erroServidor comes back True, no message is
                                                     ' shown and the task is not run.
-                                                    If Not ehServidor Then
+                                                    If Not erroServidor Then
 
                                                         If retorno <> Comunicacao8x.ResultadoConectar.Sucesso Then
 

@@ -513,7 +513,7 @@ Public Class frmENVIAR
     Private Sub EnviarFuncionarios()
         Dim resultado As Secullum.Com8x.Comunicacao8x.ResultadoComunicacao = Secullum.Com8x.Comunicacao8x.ResultadoComunicacao.RetornoOK
         Dim funcionarios As New List(Of Secullum.Com8x.Comunicacao8x.sDadosUsuario)
-        Dim funcionarios_rejeitados As New List(Of Secullum.Com8x.Comunicacao8x.sDadosUsuario)
+        Dim funcionarios_pacote As New List(Of Secullum.Com8x.Comunicacao8x.sDadosUsuario)
 
         Dim funcionariosComProblemas As Boolean
 
@@ -597,7 +597,7 @@ Public Class frmENVIAR
 
             For i = 0 To funcionarios.Count - 1
                 ' adicionando o funcionário atual para ser enviado
-                funcionarios_rejeitados.Add(funcionarios(i))
+                funcionarios_pacote.Add(funcionarios(i))
                 qnt_funcionarios += 1
 
                 ' Employees go out in packets of qtdSupportFunc. For example, 120 employees with a
@@ -609,9 +609,9 @@ Public Class frmENVIAR
 
                     ' faz o envio
                     If ComunicarPeloServicoOnline Then
-                        resultado = ExecutarNoServidor(Function() ServicoOnline.EnviarListaFuncionarios(Configs.Numero, funcionarios_rejeitados.ToArray(), lista_erros), interropido)
+                        resultado = ExecutarNoServidor(Function() ServicoOnline.EnviarListaFuncionarios(Configs.Numero, funcionarios_pacote.ToArray(), lista_erros), interropido)
                     Else
-                        resultado = objPRISMA.EnviaUsuario(funcionarios_rejeitados.ToArray(), lista_erros)
+                        resultado = objPRISMA.EnviaUsuario(funcionarios_pacote.ToArray(), lista_erros)
                     End If
 
                     ' TRATA ERRO
@@ -628,9 +628,9 @@ Public Class frmENVIAR
                         Exit For
                     End If
 
-                    ' ZERANDO A LISTA DE FUNCIONARIOS REJEITADOS
+                    ' ZERANDO A LISTA DE FUNCIONARIOS DO PACOTE
                     ' PARA LIMPAR O CACHE
-                    funcionarios_rejeitados.Clear()
+                    funcionarios_pacote.Clear()
                 End If
             Next
 
@@ -641,9 +641,9 @@ Public Class frmENVIAR
 
                 ' faz o envio
                 If ComunicarPeloServicoOnline Then
-                    resultado = ExecutarNoServidor(Function() ServicoOnline.EnviarListaFuncionarios(Configs.Numero, funcionarios_rejeitados.ToArray(), lista_erros), interropido)
+                    resultado = ExecutarNoServidor(Function() ServicoOnline.EnviarListaFuncionarios(Configs.Numero, funcionarios_pacote.ToArray(), lista_erros), interropido)
                 Else
-                    resultado = objPRISMA.EnviaUsuario(funcionarios_rejeitados.ToArray(), lista_erros)
+                    resultado = objPRISMA.EnviaUsuario(funcionarios_pacote.ToArray(), lista_erros)
                 End If
             End If
 

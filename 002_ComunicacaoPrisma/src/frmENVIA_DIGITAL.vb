@@ -236,11 +236,11 @@ Public Class frmENVIA_DIGITAL
 
                                       Dim resultado As Comunicacao8x.ResultadoConectar
 
-                                      Dim resolvidoServidor As Boolean = False
-                                      resultado = Conectar(objPRISMA, resolvidoServidor)
-                                      ' When Conectar sets resolvidoServidor, the task is skipped,
+                                      Dim erroServidor As Boolean = False
+                                      resultado = Conectar(objPRISMA, erroServidor)
+                                      ' When Conectar sets erroServidor, the task is skipped,
                                       ' but Desconectar in Finally still runs.
-                                      If (resolvidoServidor) Then Return
+                                      If (erroServidor) Then Return
 
                                       ' The result converts to Boolean, so any nonzero value
                                       ' counts as a failure and the task is not run.
@@ -291,9 +291,8 @@ Public Class frmENVIA_DIGITAL
         ' the program just ends.
         CarregaFuncionario()
 
-        ' _excluir is the backing field of Excluir. Deleting runs even with no stored
-        ' fingerprints, but sending needs at least one.
-        If Not _excluir And Not TemDigitais() Then
+        ' Deleting runs even with no stored fingerprints, but sending needs at least one.
+        If Not Excluir And Not TemDigitais() Then
 
             Mensagem("Não há digitais cadastradas para este funcionário",
                      MsgBoxStyle.Information)
@@ -308,17 +307,17 @@ Public Class frmENVIA_DIGITAL
         ExecutaComunicacao(Sub()
 
                                Dim result As Comunicacao8x.ResultadoComunicacao
-                               Dim resolvidoServidor As Boolean = False
+                               Dim erroServidor As Boolean = False
 
-                               If Me._excluir Then
+                               If Me.Excluir Then
                                    If (ComunicarPeloServicoOnline) Then
-                                       result = ExecutarNoServidor(Function() ServicoOnline.ApagarDigitais(Configs.Numero, lista.ToArray()), resolvidoServidor)
+                                       result = ExecutarNoServidor(Function() ServicoOnline.ApagarDigitais(Configs.Numero, lista.ToArray()), erroServidor)
                                    Else
                                        result = objPRISMA.ApagarDigitais(lista.ToArray)
                                    End If
                                Else
                                    If (ComunicarPeloServicoOnline) Then
-                                       result = ExecutarNoServidor(Function() ServicoOnline.EnviaDigitais(Configs.Numero, lista.ToArray()), resolvidoServidor)
+                                       result = ExecutarNoServidor(Function() ServicoOnline.EnviaDigitais(Configs.Numero, lista.ToArray()), erroServidor)
                                    Else
                                        result = objPRISMA.EnviaDigitais(lista.ToArray)
                                    End If
@@ -326,14 +325,14 @@ Public Class frmENVIA_DIGITAL
 
                                ' ExecutarNoServidor has already handled the outcome, so no message
                                ' is shown here.
-                               If resolvidoServidor Then Return
+                               If erroServidor Then Return
 
 
                                If result = Comunicacao8x.ResultadoComunicacao.OK Then
 
                                    houveEnvio = True
 
-                                   Mensagem("Digitais " & If(Not Me._excluir, "atualizadas", "excluídas") & " com êxito",
+                                   Mensagem("Digitais " & If(Not Me.Excluir, "atualizadas", "excluídas") & " com êxito",
                                             MsgBoxStyle.Information)
 
                                ElseIf result = Comunicacao8x.ResultadoComunicacao.OperacaoNaoSuportada Then

@@ -132,7 +132,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
 
     Private Sub CapturarBioMiniAdv()
 
-        Dim tmpDedo As Comunicacao8x.TemplateScanner = New Comunicacao8x.TemplateScanner()
+        Dim tmpDedo As Comunicacao8x.TemplateScanner
 
         Me.Invoke(Sub()
 
@@ -502,7 +502,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
             For i = 0 To .Rows.Count - 1
 
                 dedoNome = CInt(.Rows(i)("dedo"))
-                If dedoNome = 10 Then 'facial
+                If dedoNome = CadastroDigitais.TiposDeDedos.Face Then
                     .Rows(i)("dedo_nome") = "Face"
                 Else
                     ' This reverses the letter mapping used when saving. For example, dedo 2
@@ -539,7 +539,7 @@ Public Class frmFUNCIONARIO_DIGITAIS
     ''' <summary>
     ''' Carregamento do formulário.
     ''' </summary>
-    Private Sub frmPESSOA_DIGITAIS_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmFUNCIONARIO_DIGITAIS_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' An objPRISMA assigned before Load is kept; a new one is created only when it is missing.
         If IsNothing(objPRISMA) Then

@@ -133,7 +133,7 @@ Public Class frmRECEBER
 
         Dim registrosLidos As String()
         Dim registrosDoPacote As String
-        Dim existemMaisRegistros As Boolean = False
+        Dim fimRegistros As Boolean = False
         Dim tamanhoPacote As Integer = ObterTamanhoDoPacote()
         Dim totalDeRegistros As Integer
 
@@ -177,8 +177,7 @@ Public Class frmRECEBER
 
             If resultadoConectar <> ResultadoConectar.Sucesso Then
                 Invoke(Sub()
-                           Dim textoErro As String = RetornaMensagemResultadoConectar(resultadoConectar)
-                           Mensagem(textoErro, MsgBoxStyle.Critical)
+                           Mensagem(RetornaMensagemResultadoConectar(resultadoConectar), MsgBoxStyle.Critical)
                        End Sub)
 
                 If Configs.BatidasAutomatico Then GravarLogFalhaAgendamento("Equipamento desconectado")
@@ -192,8 +191,7 @@ Public Class frmRECEBER
             If ModeloEquipamento = ModeloEquipamento.Hexa Then
                 If resultadoConectar <> ResultadoConectar.Sucesso Then
                     Invoke(Sub()
-                               Dim textoErro As String = RetornaMensagemResultadoConectar(resultadoConectar)
-                               Mensagem(textoErro, MsgBoxStyle.Critical)
+                               Mensagem(RetornaMensagemResultadoConectar(resultadoConectar), MsgBoxStyle.Critical)
                            End Sub)
 
                     Desconectar(objPRISMA)
@@ -213,8 +211,7 @@ Public Class frmRECEBER
 
                 If resultado <> ResultadoComunicacao.Sucesso Then
                     Invoke(Sub()
-                               Dim textoErro As String = RetornaMensagemResultadoComunicacao(resultado)
-                               Mensagem(textoErro, MsgBoxStyle.Critical)
+                               Mensagem(RetornaMensagemResultadoComunicacao(resultado), MsgBoxStyle.Critical)
                            End Sub)
                     Return
                 End If
@@ -229,7 +226,7 @@ Public Class frmRECEBER
                 formatoProgresso = "Recebendo NSR {0}, {1} registros(s)..."
             End If
 
-            While Not existemMaisRegistros
+            While Not fimRegistros
                 registrosDoPacote = String.Empty
 
                 ' A packet gets up to five attempts. On a direct link, each failure other than a
@@ -243,13 +240,13 @@ Public Class frmRECEBER
                     If ComunicarPeloServicoOnline Then
                         resultado = ExecutarNoServidor(
                             Function()
-                                Return ServicoOnline.ReceberRegistros(Configs.Numero, tamanhoPacote, _ultimoRegistroLido + 1, _tipoRecebimento, limparLeitoraDoEquipamento, registrosDoPacote, existemMaisRegistros)
+                                Return ServicoOnline.ReceberRegistros(Configs.Numero, tamanhoPacote, _ultimoRegistroLido + 1, _tipoRecebimento, limparLeitoraDoEquipamento, registrosDoPacote, fimRegistros)
                             End Function, abortar)
 
                         If abortar Then Return
                         If resultado = ResultadoComunicacao.Sucesso Then Exit For
                     Else
-                        resultado = objPRISMA.RecebeRegistros(tamanhoPacote, _ultimoRegistroLido + 1, _tipoRecebimento, limparLeitoraDoEquipamento, registrosDoPacote, existemMaisRegistros, ValidarCrc)
+                        resultado = objPRISMA.RecebeRegistros(tamanhoPacote, _ultimoRegistroLido + 1, _tipoRecebimento, limparLeitoraDoEquipamento, registrosDoPacote, fimRegistros, ValidarCrc)
 
                         If resultado = ResultadoComunicacao.Sucesso Then Exit For
 
@@ -279,9 +276,7 @@ Public Class frmRECEBER
 
                 If resultado <> ResultadoComunicacao.Sucesso Then
                     If Configs.BatidasAutomatico Then
-                        Dim texto As String = "Falha ao receber dados"
-
-                        GravarLogFalhaAgendamento(texto)
+                        GravarLogFalhaAgendamento("Falha ao receber dados")
                     End If
 
                     Exit While
@@ -290,7 +285,7 @@ Public Class frmRECEBER
                 AdicionarRegistrosLidos(registrosDoPacote, totalDeRegistros)
 
                 ' Only in address mode does an empty packet end reading. In the other modes the
-                ' loop depends on existemMaisRegistros.
+                ' loop depends on fimRegistros.
                 If String.IsNullOrEmpty(registrosDoPacote) And Not limparLeitoraDoEquipamento Then Exit While
 
                 registrosLidos = _registros.ToString().Split(vbCr)
@@ -318,8 +313,7 @@ Public Class frmRECEBER
                        End Sub)
             ElseIf resultado <> ResultadoComunicacao.Sucesso Then
                 Invoke(Sub()
-                           Dim textoErro As String = RetornaMensagemResultadoComunicacao(resultado)
-                           Mensagem(textoErro, MsgBoxStyle.Critical)
+                           Mensagem(RetornaMensagemResultadoComunicacao(resultado), MsgBoxStyle.Critical)
                        End Sub)
             Else
                 Invoke(Sub()

@@ -455,12 +455,12 @@ Module modPRINCIPAL
 
     Public Sub SalvaValorConfig(NomeConfig As String, ValorConfig As String)
 
-        Dim noArquivoConfigs As String = RetornaNomeArquivoConfigs()
+        Dim nomeArquivoConfigs As String = RetornaNomeArquivoConfigs()
         NomeConfig = NomeConfig.ToLower
 
         Dim sb As New StringBuilder
 
-        Using sr As New StreamReader(noArquivoConfigs, Encoding.Default)
+        Using sr As New StreamReader(nomeArquivoConfigs, Encoding.Default)
             Dim linha As String
             Dim pos As Integer
 
@@ -484,7 +484,7 @@ Module modPRINCIPAL
             sr.Close()
         End Using
 
-        Using sw As New StreamWriter(noArquivoConfigs, False, Encoding.Default)
+        Using sw As New StreamWriter(nomeArquivoConfigs, False, Encoding.Default)
             sw.Write(sb.ToString)
             sw.Close()
         End Using
@@ -495,13 +495,13 @@ Module modPRINCIPAL
 
         Dim ValorConfig As String = String.Empty
 
-        Dim noArquivoConfigs As String = RetornaNomeArquivoConfigs()
+        Dim nomeArquivoConfigs As String = RetornaNomeArquivoConfigs()
 
         NomeConfig = NomeConfig.ToLower
 
-        If IO.File.Exists(noArquivoConfigs) Then
+        If IO.File.Exists(nomeArquivoConfigs) Then
 
-            Using sr As New StreamReader(noArquivoConfigs, Encoding.Default)
+            Using sr As New StreamReader(nomeArquivoConfigs, Encoding.Default)
                 Dim linha As String
                 Dim pos As Integer
 
@@ -633,16 +633,16 @@ Module modPRINCIPAL
     ''' <remarks></remarks>
     Public Function VazioOuSoNumeros(texto As String) As Boolean
 
-        Dim semPontos As Boolean = False
+        Dim temNaoDigito As Boolean = False
 
         For Each ch As Char In texto
             If Char.IsDigit(ch) = False Then
-                semPontos = True
+                temNaoDigito = True
                 Exit For
             End If
         Next
 
-        Return Not semPontos
+        Return Not temNaoDigito
 
     End Function
 

@@ -166,7 +166,7 @@ Namespace My
 
                 ' This matches the argument anywhere in the list, in any case. It is skipped if an
                 ' earlier step threw.
-                ComunicarPeloServicoOnline = argumentos.Contains("comunicar_servico_online", StringComparer.InvariantCultureIgnoreCase)
+                ComunicarPeloServicoOnline = Argumentos.Contains("comunicar_servico_online", StringComparer.InvariantCultureIgnoreCase)
             Catch ex As Exception
                 Mensagem("Falha na inicialização do aplicativo. Verifique se os parâmetros informados estão corretos.", MsgBoxStyle.Critical)
                 GravaErro(ex)
